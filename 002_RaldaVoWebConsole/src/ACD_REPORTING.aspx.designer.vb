@@ -1,0 +1,2 @@
+Partial Public Class ACD_REPORTING
+End Class

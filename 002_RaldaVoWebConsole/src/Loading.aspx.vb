@@ -1,0 +1,33 @@
+Public Class Loading
+    Inherits System.Web.UI.Page
+    Protected WithEvents Label1 As System.Web.UI.WebControls.Label
+
+#Region " Web Form Designer Generated Code "
+
+    'This call is required by the Web Form Designer.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+
+    'NOTE: The following placeholder declaration is required by the Web Form Designer.
+    'Do not delete or move it.
+    Private designerPlaceholderDeclaration As System.Object
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        'CODEGEN: This method call is required by the Web Form Designer
+        'Do not modify it using the code editor.
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        'Put user code to initialize the page here
+        Response.Cache.SetNoStore()
+        Label1.Text = Now.ToLongTimeString
+        Response.Write("Loading ...")
+        Response.Write("<script>window.open('WebForm1.aspx','main');</script>")
+
+    End Sub
+
+End Class
