@@ -277,6 +277,42 @@ namespace SKCLLib
         [return: System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.I4)]
         [System.Runtime.InteropServices.DispIdAttribute(525)]
         public virtual extern int SemTest();
+        public virtual extern event _ILFileEvents_StatusChangedEventHandler StatusChanged;
+        public virtual extern event _ILFileEvents_ExpiredEventHandler Expired;
+        public virtual extern event _ILFileEvents_ClockTurnedBackEventHandler ClockTurnedBack;
+        public virtual extern event _ILFileEvents_TimerExpiredEventHandler TimerExpired;
+        public virtual extern event _ILFileEvents_TriggerEventHandler Trigger;
+        public virtual extern event _ILFileEvents_ErrorEventHandler Error;
+        public virtual extern event _ILFileEvents_CPCheckFailedEventHandler CPCheckFailed;
+    }
+
+    /// <summary>
+    /// The coclass interface: `new LFile()` in a caller creates `LFileClass`, with the methods of
+    /// `ILFile` and the events of `_ILFileEvents_Event`.
+    /// </summary>
+    [System.Runtime.InteropServices.ComImport()]
+    [System.Runtime.InteropServices.GuidAttribute("F83FB968-D981-11D2-A80A-00104BF191A4")]
+    [System.Runtime.InteropServices.CoClassAttribute(typeof(LFileClass))]
+    public interface LFile : ILFile, _ILFileEvents_Event
+    {
+    }
+
+    /// <summary>
+    /// The events of the `_ILFileEvents` source interface. `ComEventInterface` names the provider
+    /// that the runtime creates to attach a handler through the object's connection point.
+    /// </summary>
+    [System.Runtime.InteropServices.ComEventInterfaceAttribute(typeof(_ILFileEvents), typeof(_ILFileEvents_EventProvider))]
+    [System.Runtime.InteropServices.ComVisibleAttribute(false)]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
+    public interface _ILFileEvents_Event
+    {
+        event _ILFileEvents_StatusChangedEventHandler StatusChanged;
+        event _ILFileEvents_ExpiredEventHandler Expired;
+        event _ILFileEvents_ClockTurnedBackEventHandler ClockTurnedBack;
+        event _ILFileEvents_TimerExpiredEventHandler TimerExpired;
+        event _ILFileEvents_TriggerEventHandler Trigger;
+        event _ILFileEvents_ErrorEventHandler Error;
+        event _ILFileEvents_CPCheckFailedEventHandler CPCheckFailed;
     }
     
     /// <summary>
@@ -343,48 +379,41 @@ namespace SKCLLib
     }
 
     /// <summary>
-    /// `ComVisible(false)` keeps this delegate out of any exported type library. `TypeLibType` 16
-    /// is `FHidden`. Its empty signature must match `TimerExpired`.
+    /// `ComVisible(false)` keeps this delegate out of any exported type library. Its empty
+    /// signature must match `TimerExpired`.
     /// </summary>
     [System.Runtime.InteropServices.ComVisibleAttribute(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void _ILFileEvents_TimerExpiredEventHandler();
     /// <summary>
     /// Must keep the `VariantBool` marshalling of `StatusChanged`, so the sink reads the `startup`
     /// flag the same way.
     /// </summary>
     [System.Runtime.InteropServices.ComVisibleAttribute(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void _ILFileEvents_StatusChangedEventHandler([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.VariantBool)] bool startup);
     /// <summary>
     /// Signature must match `Expired`, which has no arguments.
     /// </summary>
     [System.Runtime.InteropServices.ComVisibleAttribute(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void _ILFileEvents_ExpiredEventHandler();
     /// <summary>
     /// Signature must match `Error`, which has no arguments.
     /// </summary>
     [System.Runtime.InteropServices.ComVisibleAttribute(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void _ILFileEvents_ErrorEventHandler();
     /// <summary>
     /// The parameter order and types must match `Trigger`: `event_num`, then `event_data`.
     /// </summary>
     [System.Runtime.InteropServices.ComVisibleAttribute(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void _ILFileEvents_TriggerEventHandler([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.I4)] int event_num, [System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.I4)] int event_data);
     /// <summary>
     /// Signature must match `CPCheckFailed`, which has no arguments.
     /// </summary>
     [System.Runtime.InteropServices.ComVisibleAttribute(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void _ILFileEvents_CPCheckFailedEventHandler();
     /// <summary>
     /// Signature must match `ClockTurnedBack`, which has no arguments.
     /// </summary>
     [System.Runtime.InteropServices.ComVisibleAttribute(false)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(16)))]
     public delegate void _ILFileEvents_ClockTurnedBackEventHandler();
     /// <summary>
     /// This enum starts at 0, so `default(tagSKSEMTYPES)` is `skSEM_FILE`. No member shown here
