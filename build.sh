@@ -3,15 +3,17 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+export MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH:-$(mktemp -d)}"
 dotnet build RaldaVo.slnx -nologo -v q -clp:ErrorsOnly
+gcc -shared -fPIC -O2 -o stubs/serialline/modemlines.so stubs/serialline/modemlines.c -ldl
 runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 status=0
-mono "$runner" $(ls */tests/bin/Debug/net48/*.Tests.dll) -noshadow > .test-output.txt 2>&1 || status=$?
+LD_PRELOAD="$PWD/stubs/serialline/modemlines.so" mono "$runner" $(ls */tests/bin/Debug/net48/*.Tests.dll) -noshadow -parallel none > .test-output.txt 2>&1 || status=$?
 cat .test-output.txt
 passed=0; failed=0
 while read -r total errors failedHere; do
   passed=$((passed + total - errors - failedHere)); failed=$((failed + errors + failedHere))
-done < <(sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\),.*/\1 \2 \3/p' .test-output.txt)
+done < <(sed -n 's/.*Total: *\([0-9]*\), Errors: *\([0-9]*\), Failed: *\([0-9]*\),.*/\1 \2 \3/p' .test-output.txt)
 rm -f .test-output.txt
 echo "$passed passed, $failed failed"
 [ "$status" -eq 0 ] && [ "$failed" -eq 0 ]

@@ -1,0 +1,15 @@
+#!/usr/bin/env bash
+# Installs RaldaVo into its app folder (default ~/RaldaVo) from the build's output (run ./build.sh
+# first): the switch definitions, db1.mdb made from its schema (kept if it exists), and the app
+# folder as AppStartPath in HKLM\Software\Focus.
+set -euo pipefail
+cd "$(dirname "$0")"
+mkdir -p "${1:-$HOME/RaldaVo}"
+app="$(cd "${1:-$HOME/RaldaVo}" && pwd)"
+cp 004_SMDRLib/data/*.inf "$app/"
+if [ ! -e "$app/db1.mdb" ]; then
+  : > "$app/db1.mdb"
+  csharp -r:stubs/ADODB/bin/Debug/net48/ADODB.dll -e "var db = new ADODB.Connection(); db.Open(@\"Data Source=$app/db1.mdb\"); db.Execute(System.IO.File.ReadAllText(\"004_SMDRLib/data/db1.sql\"));" > /dev/null
+fi
+csharp -e "Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@\"Software\Focus\").SetValue(\"AppStartPath\", @\"$app\");" > /dev/null
+echo "Installed in $app"
