@@ -240,8 +240,9 @@ namespace CassiniService
 		internal static void RunCassini()
 		{
 			// A non-interactive session is taken to mean the service control manager launched the
-			// process.
-			if (Environment.UserInteractive) {
+			// process. Mono's UserInteractive is always false, so there only a start by
+			// mono-service (whose own path is the first argument) runs the service.
+			if (Type.GetType("Mono.Runtime") == null ? Environment.UserInteractive : !Environment.GetCommandLineArgs()[0].Contains("mono-service")) {
 				RunAsConsole(Environment.GetCommandLineArgs());
 			}
 			else {
