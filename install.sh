@@ -1,13 +1,13 @@
 #!/usr/bin/env bash
 # Installs RaldaVo into its app folder (default ~/RaldaVo) from the build's output (run ./build.sh
-# first): the switch definitions, db1.mdb made from its schema (kept if it exists), the app folder
+# first): the program with the browser and serial-line stand-ins, the switch definitions, db1.mdb made from its schema (kept if it exists), the app folder
 # as AppStartPath in HKLM\Software\Focus, and the Cassini web server under the app folder's
 # "Program Files" (the start commands set ProgramFiles to it).
 set -euo pipefail
 cd "$(dirname "$0")"
 mkdir -p "${1:-$HOME/RaldaVo}"
 app="$(cd "${1:-$HOME/RaldaVo}" && pwd)"
-cp 004_SMDRLib/data/*.inf "$app/"
+cp 003_RaldaVo/src/bin/Debug/net48/* 004_SMDRLib/data/*.inf stubs/IExplore/IExplore stubs/serialline/modemlines.so "$app/"
 if [ ! -e "$app/db1.mdb" ]; then
   : > "$app/db1.mdb"
   csharp -r:stubs/ADODB/bin/Debug/net48/ADODB.dll -e "var db = new ADODB.Connection(); db.Open(@\"Data Source=$app/db1.mdb\"); db.Execute(System.IO.File.ReadAllText(\"004_SMDRLib/data/db1.sql\"));" > /dev/null

@@ -14,7 +14,7 @@ Public Class Rs232
     Public StopBit As Integer = 1
     Public BufferSize As Integer = 4096
     ''' <summary>The bytes of the last Read.</summary>
-    Public InputStream As Byte()
+    Public InputStream As New Collections.Generic.List(Of Byte)
     Private m_Port As SerialPort
 
     Public Sub Open()
@@ -32,8 +32,8 @@ Public Class Rs232
         Catch ex As TimeoutException
             Return -1
         End Try
-        ReDim Preserve buffer(Read - 1)
-        InputStream = buffer
+        InputStream.Clear()
+        InputStream.AddRange(buffer.Take(Read))
     End Function
 
     Public Sub Close()

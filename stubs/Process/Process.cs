@@ -1,0 +1,30 @@
+// Stand-in for one framework member, Process.GetProcessesByName, which fails here for a program run
+// by Mono: every such process is named after the runtime ("mono-sgen"), while GetCurrentProcess
+// names it after its program. This finds the processes whose command line runs the program of that
+// name. It sits in the global namespace so that Visual Basic finds it before System.Diagnostics'.
+using System.Collections.Generic;
+using System.IO;
+
+public class Process : System.Diagnostics.Process
+{
+    public static new System.Diagnostics.Process[] GetProcessesByName(string processName)
+    {
+        List<System.Diagnostics.Process> found = new List<System.Diagnostics.Process>();
+        foreach (System.Diagnostics.Process process in GetProcesses()) {
+            string commandLine = "";
+            try {
+                commandLine = File.ReadAllText("/proc/" + process.Id + "/cmdline");
+            }
+            catch (IOException) {
+            }
+            catch (System.UnauthorizedAccessException) {
+            }
+            bool runsIt = string.Compare(process.ProcessName, processName, true) == 0;
+            foreach (string argument in commandLine.Split('\0'))
+                runsIt |= string.Compare(Path.GetFileName(argument), processName + ".exe", true) == 0;
+            if (runsIt)
+                found.Add(process);
+        }
+        return found.ToArray();
+    }
+}
