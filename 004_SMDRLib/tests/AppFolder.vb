@@ -16,7 +16,9 @@ Public Module AppFolder
         db.Open("Data Source=" & folder & "\db1.mdb")
         db.Execute(File.ReadAllText(Path.Combine(data, "db1.sql")))
         db.Close()
-        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Focus").SetValue("AppStartPath", folder)
+        Using focus As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Focus")
+            focus.SetValue("AppStartPath", folder)
+        End Using
         Environment.CurrentDirectory = folder
         Return folder
     End Function

@@ -149,6 +149,10 @@ namespace ADODB
         internal readonly DataTable Table;
         internal int Position;
 
+        public Recordset() : this(new DataTable())
+        {
+        }
+
         internal Recordset(DataTable table)
         {
             Table = table;

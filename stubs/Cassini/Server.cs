@@ -53,8 +53,8 @@ namespace Cassini
         /// <summary>Also safe while Start has not finished: the service may restart its apps at any time.</summary>
         public void Stop()
         {
-            if (listener != null) listener.Close();
-            if (host != null) host.Shutdown();
+            if (listener != null)
+                listener.Close();
         }
 
         void Listen()
@@ -128,11 +128,6 @@ namespace Cassini
             request.Done.WaitOne();
             request.Reply.Body = request.Output.ToArray();
             return request.Reply;
-        }
-
-        public void Shutdown()
-        {
-            HttpRuntime.UnloadAppDomain();
         }
     }
 

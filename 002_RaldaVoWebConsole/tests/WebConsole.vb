@@ -1,0 +1,119 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Net
+Imports System.Text.RegularExpressions
+
+''' <summary>
+''' The web console as the README installs and serves it: the site in the app folder's etc folder,
+''' served by the Cassini shell's /run, with a day of calls stored through SMDRLib.
+''' </summary>
+Public Class WebConsole
+    Implements IDisposable
+
+    Public ReadOnly Port As Integer = New CassiniConfiguration.Metabase().FindFreeTcpPort()
+    Private ReadOnly server As Process
+
+    Public Sub New()
+        Dim folder As String = AppFolder.Create()
+        Dim site As String = Path.Combine(folder, "etc")
+        Dim source As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../src"))
+        Directory.CreateDirectory(Path.Combine(site, "bin"))
+        For Each page As String In Directory.GetFiles(source, "*.aspx").Concat(Directory.GetFiles(source, "*.htm"))
+            File.Copy(page, Path.Combine(site, Path.GetFileName(page)))
+        Next
+        For Each library As String In Directory.GetFiles(Path.Combine(source, "bin"), "*.dll")
+            File.Copy(library, Path.Combine(site, "bin", Path.GetFileName(library)))
+        Next
+
+        Dim calls As New SMDRLib.DataHandler
+        calls.getParamBySwitch("", "PANASONIC", "KX-TDA100")
+        calls.setSMDR("12/15/2026 10:30 101 01 <I>5551234           00:02'30 1234", "PANASONIC")
+        calls.setSMDR("12/15/2026 11:00 102 01 5559999              00:01'00 1234", "PANASONIC")
+        calls.setSMDR("12/15/2026 12:00 101 02 5558888              00:04'00 1234", "PANASONIC")
+        calls.setSMDR("12/14/2026 12:00 101 02 5558888              00:09'00 1234", "PANASONIC")
+        calls.cnnConnection.Execute("INSERT INTO Department (Department, Extension, Name) VALUES ('Sales', '101', 'Ann')")
+        calls.cnnConnection.Execute("INSERT INTO Department (Department, Extension, Name) VALUES ('Sales', '102', 'Bob')")
+        calls.cnnConnection.Close()
+
+        Dim start As New ProcessStartInfo("mono", "UltiDevCassinWebServer.exe /run """ & site & """ Login.aspx " & Port & " nobrowser")
+        start.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
+        start.UseShellExecute = False
+        start.RedirectStandardInput = True
+        start.RedirectStandardOutput = True
+        server = Process.Start(start)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        server.StandardInput.WriteLine()
+        server.WaitForExit(20000)
+    End Sub
+End Class
+
+''' <summary>A browser session: keeps the cookies, follows redirects and posts a page's forms back.</summary>
+Public Class Browser
+    Private ReadOnly cookies As New CookieContainer
+    Private ReadOnly root As String
+    Public Address As Uri
+    Public Page As String
+
+    Public Sub New(ByVal console As WebConsole)
+        root = "http://localhost:" & console.Port & "/"
+    End Sub
+
+    Public Function [Get](ByVal path As String) As String
+        Return Send(path, Nothing)
+    End Function
+
+    ''' <summary>Posts the current page's form back with its hidden fields and the given ones.</summary>
+    Public Function Post(ByVal path As String, ByVal ParamArray fields() As String) As String
+        Dim body As String = ""
+        For Each hidden As Match In Regex.Matches(Page, "name=""(__\w+)"" id=""__\w+"" value=""([^""]*)""")
+            body &= hidden.Groups(1).Value & "=" & Uri.EscapeDataString(WebUtility.HtmlDecode(hidden.Groups(2).Value)) & "&"
+        Next
+        For i As Integer = 0 To fields.Length - 1 Step 2
+            body &= fields(i) & "=" & Uri.EscapeDataString(fields(i + 1)) & "&"
+        Next
+        Return Send(path, body)
+    End Function
+
+    Private Function Send(ByVal path As String, ByVal body As String) As String
+        For attempt As Integer = 1 To 100
+            Try
+                Dim request As HttpWebRequest = WebRequest.Create(root & path)
+                request.CookieContainer = cookies
+                If body IsNot Nothing Then
+                    request.Method = "POST"
+                    request.ContentType = "application/x-www-form-urlencoded"
+                    Using writer As New StreamWriter(request.GetRequestStream())
+                        writer.Write(body)
+                    End Using
+                End If
+                Return Read(request.GetResponse())
+            Catch ex As WebException When ex.Response IsNot Nothing
+                Return Read(ex.Response)
+            Catch ex As WebException When attempt < 100
+                Threading.Thread.Sleep(200)
+            End Try
+        Next
+        Return Nothing
+    End Function
+
+    Private Function Read(ByVal response As WebResponse) As String
+        Using response
+            Address = response.ResponseUri
+            Page = New StreamReader(response.GetResponseStream()).ReadToEnd()
+            Return Page
+        End Using
+    End Function
+
+    Public Function LogIn(ByVal user As String, ByVal password As String) As Browser
+        [Get]("Login.aspx")
+        Post("Login.aspx", "txtUser", user, "txtPassword", password, "Button1", "Login")
+        Return Me
+    End Function
+
+    ''' <summary>The page's text without its markup, with its spaces folded.</summary>
+    Public Function Text() As String
+        Return Regex.Replace(Regex.Replace(Page, "<[^>]+>", " "), "\s+", " ")
+    End Function
+End Class
