@@ -6,14 +6,15 @@ export MONO_IOMAP=all
 export MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH:-$(mktemp -d)}"
 dotnet build RaldaVo.slnx -nologo -v q -clp:ErrorsOnly
 gcc -shared -fPIC -O2 -o stubs/serialline/modemlines.so stubs/serialline/modemlines.c -ldl
-runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+# The runner is run from RaldaVo's test folder, which its tests take as the program's folder.
+runner=003_RaldaVo/tests/bin/Debug/net48/xunit.console.exe
 if [ -z "${DISPLAY:-}" ]; then
   Xvfb :97 -screen 0 1024x768x24 > /dev/null 2>&1 & xvfb=$!
   trap 'kill $xvfb' EXIT
   export DISPLAY=:97
 fi
 status=0
-LD_PRELOAD="$PWD/stubs/serialline/modemlines.so" mono "$runner" $(ls */tests/bin/Debug/net48/*.Tests.dll) -noshadow -parallel none > .test-output.txt 2>&1 || status=$?
+LD_PRELOAD="$PWD/stubs/serialline/modemlines.so" mono "$runner" $(ls */tests/bin/Debug/net48/*.Tests.dll) -noshadow -parallel none -appdomains denied > .test-output.txt 2>&1 || status=$?
 cat .test-output.txt
 passed=0; failed=0
 while read -r total errors failedHere; do

@@ -1,7 +1,9 @@
 #!/usr/bin/env bash
 # Installs RaldaVo into its app folder (default ~/RaldaVo) from the build's output (run ./build.sh
 # first): the program with the browser and serial-line stand-ins, the switch definitions, db1.mdb
-# made from its schema (kept if it exists), the app folder as AppStartPath in HKLM\Software\Focus,
+# made from its schema (kept if it exists), the app folder as AppStartPath in HKLM\Software\Focus
+# (with RaldaVoFirstUse on a first install, and, as Windows has them, the Run key and serial port
+# COM1 in the device map),
 # the web console in the app folder's etc folder, and the Cassini web server under the app
 # folder's "Program Files" (the start commands set ProgramFiles to it).
 set -euo pipefail
@@ -13,7 +15,12 @@ if [ ! -e "$app/db1.mdb" ]; then
   : > "$app/db1.mdb"
   csharp -r:stubs/ADODB/bin/Debug/net48/ADODB.dll -e "var db = new ADODB.Connection(); db.Open(@\"Data Source=$app/db1.mdb\"); db.Execute(System.IO.File.ReadAllText(\"004_SMDRLib/data/db1.sql\"));" > /dev/null
 fi
-csharp -e "Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@\"Software\Focus\").SetValue(\"AppStartPath\", @\"$app\");" > /dev/null
+csharp -e "var machine = Microsoft.Win32.Registry.LocalMachine;
+  machine.CreateSubKey(@\"Software\Focus\").SetValue(\"AppStartPath\", @\"$app\");
+  if (machine.CreateSubKey(@\"Software\Focus\").GetValue(\"RaldaVoFirstUse\") == null) machine.CreateSubKey(@\"Software\Focus\").SetValue(\"RaldaVoFirstUse\", \"True\");
+  machine.CreateSubKey(@\"Software\Microsoft\Windows\CurrentVersion\Run\").Close();
+  machine.CreateSubKey(@\"HARDWARE\DEVICEMAP\SERIALCOMM\").SetValue(@\"\Device\Serial0\", \"COM1\");
+  machine.Close();" > /dev/null
 mkdir -p "$app/etc/bin"
 cp 002_RaldaVoWebConsole/src/*.aspx 002_RaldaVoWebConsole/src/*.htm "$app/etc/"
 cp 002_RaldaVoWebConsole/src/bin/*.dll "$app/etc/bin/"

@@ -16,7 +16,7 @@ Public Class WebConsole
     Public Sub New()
         Dim folder As String = AppFolder.Create()
         Dim site As String = Path.Combine(folder, "etc")
-        Dim source As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../src"))
+        Dim source As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(WebConsole).Assembly.Location), "../../../../src"))
         Directory.CreateDirectory(Path.Combine(site, "bin"))
         For Each page As String In Directory.GetFiles(source, "*.aspx").Concat(Directory.GetFiles(source, "*.htm"))
             File.Copy(page, Path.Combine(site, Path.GetFileName(page)))
@@ -36,7 +36,7 @@ Public Class WebConsole
         calls.cnnConnection.Close()
 
         Dim start As New ProcessStartInfo("mono", "UltiDevCassinWebServer.exe /run """ & site & """ Login.aspx " & Port & " nobrowser")
-        start.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
+        start.WorkingDirectory = Path.GetDirectoryName(GetType(WebConsole).Assembly.Location)
         start.UseShellExecute = False
         start.RedirectStandardInput = True
         start.RedirectStandardOutput = True

@@ -2,7 +2,8 @@ Public Class frmAbout
     Inherits System.Windows.Forms.Form
 
     Private Sub frmAbout_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        lblProduct.Text = My.Application.Info.ProductName
-        lblVersion.Text = "Version " & My.Application.Info.Version.ToString()
+        Dim info As New ApplicationServices.AssemblyInfo(GetType(frmAbout).Assembly)
+        lblProduct.Text = info.ProductName
+        lblVersion.Text = "Version " & info.Version.ToString()
     End Sub
 End Class

@@ -135,9 +135,9 @@ Public Class frmCustomSwitch
                 ' Only the manufacturer is checked for blank.
                 If Not Me.txtManufacturer.Text = "" Then
 
-                    ' The file name and section name are upper-cased, so a manufacturer or model
-                    ' typed in any case writes to the same entry.
-                    Dim cIni As New IniFileReader(UCase(Me.txtManufacturer.Text & ".inf"))
+                    ' The manufacturer in the file name and the section name are upper-cased, so a
+                    ' manufacturer or model typed in any case writes to the same entry.
+                    Dim cIni As New IniFileReader(UCase(Me.txtManufacturer.Text) & ".inf")
 
                     cIni.SetIniValue(UCase(Me.txtModel.Text), "Extension", Me.txtExtStart.Text & "|" & Me.txtExtLength.Text)
                     cIni.SetIniValue(UCase(Me.txtModel.Text), "Date", Me.txtDateStart.Text & "|" & Me.txtDateLength.Text)
@@ -146,7 +146,7 @@ Public Class frmCustomSwitch
                     cIni.SetIniValue(UCase(Me.txtModel.Text), "Duration", Me.txtDurStart.Text & "|" & Me.txtDurLength.Text)
                     cIni.SetIniValue(UCase(Me.txtModel.Text), "Code", Me.txtCodeStart.Text & "|" & Me.txtCodeLength.Text)
 
-                    cIni.XmlDoc.Save(UCase(Me.txtManufacturer.Text & ".inf"))
+                    cIni.XmlDoc.Save(UCase(Me.txtManufacturer.Text) & ".inf")
 
                     cIni = Nothing
 

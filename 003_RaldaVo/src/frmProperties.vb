@@ -209,7 +209,7 @@ Public Class frmProperties
             End If
             procStart.Arguments = " /register """ & Application.StartupPath & _
                "\etc"" 04C33BCD-6445-4D57-B7F7-862B930E2983 Login.aspx " & _
-               txtWebServerPort.Text & " /DontKeepRunning]"
+               txtWebServerPort.Text & " /DontKeepRunning"
             Process.Start(procStart)
          End If
       End If

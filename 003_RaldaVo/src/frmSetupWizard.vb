@@ -154,7 +154,7 @@ Public Class frmSetupWizard
                     ' Registers the reports folder with Cassini: the site path, a fixed GUID, the
                     ' start page, the port the user chose, then a run option. This runs only for
                     ' the Cassini choice. For IIS the start info is built but never started.
-                    psi.Arguments = " /register """ & Application.StartupPath & "\etc"" 04C33BCD-6445-4D57-B7F7-862B930E2983 Login.aspx " & txtWebServerPort.Text & " /DontKeepRunning]"
+                    psi.Arguments = " /register """ & Application.StartupPath & "\etc"" 04C33BCD-6445-4D57-B7F7-862B930E2983 Login.aspx " & txtWebServerPort.Text & " /DontKeepRunning"
                     System.Diagnostics.Process.Start(psi)
                 End If
 

@@ -1,11 +1,12 @@
 ''' <summary>
 ''' Answers the modal dialogs that a test's click opens, as a user would: each one that opens is
-''' recorded by its caption and closed.
+''' recorded, and its button named Answer is clicked, or else it is closed.
 ''' </summary>
 Public Class Dialogs
     Implements IDisposable
 
     Public ReadOnly Seen As New List(Of Form)
+    Public Answer As String = "OK"
     Private ReadOnly timer As New Timer With {.Interval = 100}
     Private ReadOnly owner As Form
 
@@ -19,7 +20,8 @@ Public Class Dialogs
         For Each open As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If open IsNot owner AndAlso open.Modal Then
                 Seen.Add(open)
-                open.Close()
+                Dim button As Button = open.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = Answer)
+                If button Is Nothing Then open.Close() Else button.PerformClick()
             End If
         Next
     End Sub

@@ -7,7 +7,7 @@ Imports System.IO
 ''' </summary>
 Public Module AppFolder
     Public Function Create() As String
-        Dim data As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim data As String = Path.GetDirectoryName(GetType(AppFolder).Assembly.Location)
         Dim folder As String = Path.Combine(Path.GetTempPath(), "raldavo-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         File.Copy(Path.Combine(data, "PANASONIC.inf"), Path.Combine(folder, "PANASONIC.inf"))

@@ -34,7 +34,7 @@ public class CassiniTests : IDisposable
     static Process Start(params string[] args)
     {
         ProcessStartInfo start = new ProcessStartInfo("mono", "UltiDevCassinWebServer.exe " + string.Join(" ", args));
-        start.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory;
+        start.WorkingDirectory = Path.GetDirectoryName(typeof(CassiniTests).Assembly.Location);
         start.UseShellExecute = false;
         start.RedirectStandardInput = true;
         start.RedirectStandardOutput = true;

@@ -1,0 +1,173 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports Microsoft.Win32
+Imports Xunit
+
+''' <summary>
+''' The setup wizard, Properties and the custom switch dialog, driven through their controls, in
+''' the program's folder (the test runner's), with the Cassini shell under a ProgramFiles of the
+''' test's own, one serial port, COM3, in the machine's device map, and its Run key.
+''' </summary>
+Public Class SettingsTests
+    Private ReadOnly metabase As String
+
+    Public Sub New()
+        AppFolder.Create()
+        Environment.CurrentDirectory = Application.StartupPath
+        File.Delete(strINI)
+        File.Delete("ACME.inf")
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "etc"))
+        File.WriteAllText(Path.Combine(Application.StartupPath, "etc", "Login.aspx"), "")
+
+        Dim programFiles As String = Path.Combine(Path.GetTempPath(), "programs-" & Guid.NewGuid().ToString("N"))
+        Dim cassini As String = Path.Combine(programFiles, "UltiDev", "Cassini Web Server for ASP.NET 1.1")
+        Directory.CreateDirectory(cassini)
+        For Each name As String In Directory.GetFiles(Application.StartupPath, "UltiDevCassinWebServer*").Concat({"Cassini.dll", "NetFwTypeLib.dll", "IWshRuntimeLibrary.dll"})
+            File.Copy(Path.Combine(Application.StartupPath, Path.GetFileName(name)), Path.Combine(cassini, Path.GetFileName(name)))
+        Next
+        Environment.SetEnvironmentVariable("ProgramFiles", programFiles)
+        metabase = Path.Combine(programFiles, "Metabase.xml")
+        Environment.SetEnvironmentVariable("CASSINI_METABASE", metabase)
+        Using ports As RegistryKey = Registry.LocalMachine.CreateSubKey("HARDWARE\DEVICEMAP\SERIALCOMM")
+            ports.SetValue("\Device\Serial0", "COM3")
+        End Using
+        Registry.LocalMachine.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Run").Close()
+    End Sub
+
+    Private Function NewWizard() As frmSetupWizard
+        NewWizard = New frmSetupWizard
+        NewWizard.Show()
+        Application.DoEvents()
+    End Function
+
+    Private Sub Finish(ByVal wizard As frmSetupWizard, ByVal webPort As String)
+        wizard.Button2.PerformClick()
+        wizard.txtWebServerPort.Text = webPort
+        wizard.Button7.PerformClick()
+        Using dialogs As New Dialogs(wizard)
+            wizard.Button5.PerformClick()
+            Assert.Empty(dialogs.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>frmSplash reads the settings back as it does before collecting.</summary>
+    Private Function SplashWithSettings() As frmSplash
+        SplashWithSettings = New frmSplash
+        Using dialogs As New Dialogs(SplashWithSettings)
+            GetType(frmSplash).GetMethod("chkINI", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(SplashWithSettings, Nothing)
+            Assert.Empty(dialogs.Seen)
+        End Using
+    End Function
+
+    ''' <summary>Waits for the Cassini shell that the form started to write the metabase.</summary>
+    Private Function Registration(ByVal port As String) As String
+        For attempt As Integer = 1 To 100
+            Dim text As String = If(File.Exists(metabase), File.ReadAllText(metabase), "")
+            If text.Contains("Port=""" & port & """") Then Return text
+            Thread.Sleep(200)
+        Next
+        Return ""
+    End Function
+
+    <Fact>
+    Public Sub WizardSavesSerialSettingsThatTheSplashReadsAndRegistersTheWebConsole()
+        Dim wizard As frmSetupWizard = NewWizard()
+        Assert.Equal("PANASONIC", wizard.ComboBox1.Text)
+        Assert.Equal("KX-TDA100", wizard.ComboBox2.Text)
+        Assert.Equal({"9600", "None", "8", "1"}, {wizard.ComboBaud.Text, wizard.ComboParity.Text, wizard.ComboDataBits.Text, wizard.ComboStopBits.Text})
+        Assert.Equal({"COM3", "TCP/IP"}, wizard.ComboPort.Items.Cast(Of String).ToArray())
+        wizard.Button1.PerformClick()
+        Finish(wizard, "8085")
+
+        Dim splash As frmSplash = SplashWithSettings()
+        Assert.Equal("RaldaVo COM3,9600,0,8,1", splash.NotifyIcon1.Text)
+        Assert.Equal(8085, WebPort)
+        Dim registered As String = Registration("8085")
+        Assert.Contains("ID=""04c33bcd-6445-4d57-b7f7-862b930e2983""", registered)
+        Assert.Contains("KeepRunning=""False""", registered)
+    End Sub
+
+    <Fact>
+    Public Sub WizardRefusesAnInvalidAddressAndSavesTcpSettings()
+        Dim wizard As frmSetupWizard = NewWizard()
+        wizard.ComboPort.Text = "TCP/IP"
+        wizard.Button1.PerformClick()
+        wizard.txtTCPHost.Text = "300.1.2.3"
+        Using dialogs As New Dialogs(wizard)
+            wizard.Button2.PerformClick()
+            Assert.Single(dialogs.Seen)
+        End Using
+        Assert.True(wizard.PanelRS232.Visible)
+        wizard.txtTCPHost.Text = "127.0.0.1"
+        wizard.txtTCPPort.Text = "2300"
+        wizard.txtTCPPassword.Text = "secret"
+        Finish(wizard, "8086")
+
+        Dim splash As frmSplash = SplashWithSettings()
+        Assert.Equal("RaldaVo TCP/IP:127.0.0.1", splash.NotifyIcon1.Text)
+        Assert.Equal(2300, splash.Telnet1.RemotePort)
+    End Sub
+
+    <Fact>
+    Public Sub PropertiesShowTheSettingsAndAChangedPortIsSavedAndRegisteredAgain()
+        Dim wizard As frmSetupWizard = NewWizard()
+        wizard.Button1.PerformClick()
+        Finish(wizard, "8087")
+        Assert.NotEqual("", Registration("8087"))
+
+        Dim properties As New frmProperties
+        properties.Show()
+        Application.DoEvents()
+        Assert.Equal({"PANASONIC", "KX-TDA100", "COM3", "9600", "8087"}, {properties.ComboBox1.Text, properties.ComboBox2.Text, properties.ComboPort.Text, properties.ComboBaud.Text, properties.txtWebServerPort.Text})
+        properties.txtWebServerPort.Text = "8088"
+        Using dialogs As New Dialogs(properties) With {.Answer = "Yes"}
+            properties.Button2.PerformClick()
+        End Using
+
+        Assert.Equal("8088", New SMDRLib.IniFileReader(strINI).GetIniValue("Application", "WebServerPort"))
+        Dim registered As String = Registration("8088")
+        Assert.Contains("ID=""04c33bcd-6445-4d57-b7f7-862b930e2983""", registered)
+        Assert.DoesNotContain("Port=""8087""", registered)
+    End Sub
+
+    <Fact>
+    Public Sub CustomSwitchIsSavedListedAndOfferedForEditing()
+        Dim custom As New frmCustomSwitch
+        custom.Show()
+        custom.txtManufacturer.Text = "acme"
+        custom.txtModel.Text = "x1"
+        custom.txtExtStart.Text = "18"
+        custom.txtExtLength.Text = "4"
+        Using dialogs As New Dialogs(custom) With {.Answer = "Yes"}
+            custom.Button1.PerformClick()
+        End Using
+        Assert.Equal("18|4", New SMDRLib.IniFileReader("ACME.inf").GetIniValue("X1", "Extension"))
+
+        Dim properties As New frmProperties
+        properties.Show()
+        Assert.Contains("ACME", properties.ComboBox1.Items.Cast(Of String))
+        properties.Close()
+
+        Dim again As New frmCustomSwitch
+        again.Show()
+        Application.DoEvents()
+        again.txtManufacturer.Text = "ACME"
+        again.txtModel.Text = "X1"
+        Using dialogs As New Dialogs(again)
+            For Each box As String In {"txtManufacturer", "txtModel"}
+                GetType(frmCustomSwitch).GetMethod(box & "_Validating", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(again, {again, New ComponentModel.CancelEventArgs})
+            Next
+            Assert.Equal("Switch Exists", Assert.Single(dialogs.Seen).Text)
+        End Using
+        Assert.Equal("18", again.txtExtStart.Text)
+
+        Dim letter As New KeyPressEventArgs("a"c)
+        Dim digit As New KeyPressEventArgs("5"c)
+        Dim keyPress As MethodInfo = GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance)
+        keyPress.Invoke(again.txtDialStart, {letter})
+        keyPress.Invoke(again.txtDialStart, {digit})
+        Assert.True(letter.Handled)
+        Assert.False(digit.Handled)
+    End Sub
+End Class
