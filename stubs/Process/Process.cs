@@ -11,17 +11,15 @@ public class Process : System.Diagnostics.Process
     {
         List<System.Diagnostics.Process> found = new List<System.Diagnostics.Process>();
         foreach (System.Diagnostics.Process process in GetProcesses()) {
-            string commandLine = "";
+            bool runsIt = false;
             try {
-                commandLine = File.ReadAllText("/proc/" + process.Id + "/cmdline");
+                runsIt = string.Compare(process.ProcessName, processName, true) == 0;
+                foreach (string argument in File.ReadAllText("/proc/" + process.Id + "/cmdline").Split('\0'))
+                    runsIt |= string.Compare(Path.GetFileName(argument), processName + ".exe", true) == 0;
             }
-            catch (IOException) {
+            catch (System.Exception) {
+                // The process ended meanwhile, or its command line can't be read.
             }
-            catch (System.UnauthorizedAccessException) {
-            }
-            bool runsIt = string.Compare(process.ProcessName, processName, true) == 0;
-            foreach (string argument in commandLine.Split('\0'))
-                runsIt |= string.Compare(Path.GetFileName(argument), processName + ".exe", true) == 0;
             if (runsIt)
                 found.Add(process);
         }
