@@ -54,6 +54,7 @@ Public Class Browser
     Private ReadOnly cookies As New CookieContainer
     Private ReadOnly root As String
     Public Address As Uri
+    Public ContentType As String
     Public Page As String
 
     Public Sub New(ByVal console As WebConsole)
@@ -64,15 +65,16 @@ Public Class Browser
         Return Send(path, Nothing)
     End Function
 
-    ''' <summary>Posts the current page's form back with its hidden fields and the given ones.</summary>
+    ''' <summary>Posts the current page's form back with its hidden fields and the given ones (which win).</summary>
     Public Function Post(ByVal path As String, ByVal ParamArray fields() As String) As String
-        Dim body As String = ""
+        Dim values As New Dictionary(Of String, String)
         For Each hidden As Match In Regex.Matches(Page, "name=""(__\w+)"" id=""__\w+"" value=""([^""]*)""")
-            body &= hidden.Groups(1).Value & "=" & Uri.EscapeDataString(WebUtility.HtmlDecode(hidden.Groups(2).Value)) & "&"
+            values(hidden.Groups(1).Value) = WebUtility.HtmlDecode(hidden.Groups(2).Value)
         Next
         For i As Integer = 0 To fields.Length - 1 Step 2
-            body &= fields(i) & "=" & Uri.EscapeDataString(fields(i + 1)) & "&"
+            values(fields(i)) = fields(i + 1)
         Next
+        Dim body As String = String.Join("&", values.Select(Function(field) field.Key & "=" & Uri.EscapeDataString(field.Value)))
         Return Send(path, body)
     End Function
 
@@ -101,6 +103,7 @@ Public Class Browser
     Private Function Read(ByVal response As WebResponse) As String
         Using response
             Address = response.ResponseUri
+            ContentType = response.ContentType
             Page = New StreamReader(response.GetResponseStream()).ReadToEnd()
             Return Page
         End Using
