@@ -32,6 +32,12 @@ namespace CassiniConfiguration
 			}
 		}
 
+		/// <summary>The metabase file's folder, made if it is missing.</summary>
+		static string EnsureFolder()
+		{
+			return Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(FilePath))).FullName;
+		}
+
 		/// <summary>
 		/// Raised, with the metabase as it now stands, when the file changes on disk.
 		/// </summary>
@@ -41,8 +47,7 @@ namespace CassiniConfiguration
 			{
 				lock (typeof(Metabase)) {
 					if (watcher == null) {
-						Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(FilePath)));
-						watcher = new FileSystemWatcher(Path.GetDirectoryName(Path.GetFullPath(FilePath)), Path.GetFileName(FilePath));
+						watcher = new FileSystemWatcher(EnsureFolder(), Path.GetFileName(FilePath));
 						watcher.Changed += new FileSystemEventHandler(OnFileChanged);
 						watcher.Created += new FileSystemEventHandler(OnFileChanged);
 						watcher.Renamed += new RenamedEventHandler(OnFileChanged);
@@ -116,7 +121,7 @@ namespace CassiniConfiguration
 				app.SetAttribute("FrameworkVersion", entry.FrameworkVersion);
 				doc.DocumentElement.AppendChild(app);
 			}
-			Directory.CreateDirectory(Path.GetDirectoryName(Path.GetFullPath(FilePath)));
+			EnsureFolder();
 			doc.Save(FilePath);
 		}
 
