@@ -13,7 +13,7 @@ Public Class CollectionTests
     Implements IDisposable
 
     Private ReadOnly splash As frmSplash
-    Private ReadOnly handler As New List(Of System.Diagnostics.Process)
+    Private ReadOnly started As New List(Of System.Diagnostics.Process)
     Private ReadOnly tcpPort As Integer = New CassiniConfiguration.Metabase().FindFreeTcpPort()
 
     Public Sub New()
@@ -25,17 +25,17 @@ Public Class CollectionTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         splash.Dispose()
-        For Each process As System.Diagnostics.Process In handler
+        For Each process As System.Diagnostics.Process In started
             If Not process.HasExited Then process.Kill()
         Next
     End Sub
 
     Private Function Start(ByVal program As String, ByVal arguments As String) As System.Diagnostics.Process
         Start = System.Diagnostics.Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .WorkingDirectory = Application.StartupPath})
-        handler.Add(Start)
+        started.Add(Start)
     End Function
 
-    Private Function Splash_(ByVal name As String) As Object
+    Private Function CallSplash(ByVal name As String) As Object
         Return GetType(frmSplash).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(splash, Nothing)
     End Function
 
@@ -51,14 +51,16 @@ Public Class CollectionTests
             ini.SetIniValue(setting(0), setting(1), setting(2))
         Next
         ini.XmlDoc.Save(strINI)
-        LogToFile = Splash_("getLogToFile")
-        Splash_("chkINI")
+        LogToFile = CallSplash("getLogToFile")
+        CallSplash("chkINI")
     End Sub
 
     Private Function Rows() As ADODB.Recordset
         Dim db As New ADODB.Connection
+        db.ConnectionTimeout = 20
         db.Open("Data Source=" & Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Focus").GetValue("AppStartPath") & "\db1.mdb")
-        Return db.Execute("SELECT * FROM SMDR ORDER BY smdrDate, smdrExtension")
+        Rows = db.Execute("SELECT * FROM SMDR ORDER BY smdrDate, smdrExtension")
+        db.Close()
     End Function
 
     Private Function RowCount() As Integer
@@ -81,12 +83,14 @@ Public Class CollectionTests
 
     <Fact>
     Public Sub SerialRecordsAreStoredAndShortLinesDropped()
+        File.Delete("COM7")
+        File.Delete("SWITCH")
         Start("socat", "pty,raw,echo=0,link=COM7 pty,raw,echo=0,link=SWITCH")
         Pump(Function() File.Exists("SWITCH"))
         Settings("7")
         Assert.Equal("RaldaVo COM7,9600,0,8,1", splash.NotifyIcon1.Text)
 
-        Dim worker As New Thread(Sub() Splash_("initSMDR"))
+        Dim worker As New Thread(Sub() CallSplash("initSMDR"))
         GetType(frmSplash).GetField("t", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(splash, worker)
         worker.Start()
         Pump(Function() IsConnected)

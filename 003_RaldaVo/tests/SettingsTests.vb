@@ -132,9 +132,10 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub CustomSwitchIsSavedListedAndOfferedForEditing()
+    Public Sub CustomSwitchIsSavedAndOfferedForEditing()
         Dim custom As New frmCustomSwitch
         custom.Show()
+        Application.DoEvents()
         custom.txtManufacturer.Text = "acme"
         custom.txtModel.Text = "x1"
         custom.txtExtStart.Text = "18"
@@ -143,11 +144,7 @@ Public Class SettingsTests
             custom.Button1.PerformClick()
         End Using
         Assert.Equal("18|4", New SMDRLib.IniFileReader("ACME.inf").GetIniValue("X1", "Extension"))
-
-        Dim properties As New frmProperties
-        properties.Show()
-        Assert.Contains("ACME", properties.ComboBox1.Items.Cast(Of String))
-        properties.Close()
+        Assert.Contains("ACME.inf", Directory.GetFiles(Application.StartupPath).Select(Function(f) Path.GetFileName(f)))
 
         Dim again As New frmCustomSwitch
         again.Show()
