@@ -2,6 +2,7 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Net;
+using System.Text.RegularExpressions;
 using System.Threading;
 using System.Xml;
 using CassiniConfiguration;
@@ -128,18 +129,29 @@ public class CassiniTests : IDisposable
         Assert.Equal(1, exitCode);
     }
 
-    [Fact]
-    public void DebugStartsRegisteredAppsAndRestartsThemWhenTheMetabaseChanges()
+    int Register(string app, string id)
     {
-        int first = new Metabase().FindFreeTcpPort();
+        Directory.CreateDirectory(Path.Combine(folder, app));
+        File.WriteAllText(Path.Combine(folder, app, "Page.aspx"), "<%@ Page Language=\"C#\" %>" + app);
         int exitCode;
-        Run(out exitCode, "/register", Path.Combine(folder, "site"), Guid.NewGuid().ToString(), "Echo.aspx", first.ToString());
+        return int.Parse(Regex.Match(Run(out exitCode, "/register", Path.Combine(folder, app), id, "Page.aspx", "0"), @"at port (\d+)").Groups[1].Value);
+    }
+
+    [Fact]
+    public void DebugServesExactlyTheRegisteredAppsWhileTheMetabaseChanges()
+    {
+        string removed = Guid.NewGuid().ToString();
+        int[] ports = { Register("first", removed), Register("second", Guid.NewGuid().ToString()) };
         using (Process service = Start("/debug")) {
             try {
-                Assert.Contains("[GET ]", Get("http://localhost:" + first + "/"));
-                Run(out exitCode, "/register", Path.Combine(folder, "site"), Guid.NewGuid().ToString(), "Echo.aspx", "0");
-                int second = int.Parse(Registered()[1].GetAttribute("Port"));
-                Assert.Contains("[GET ]", Get("http://localhost:" + second + "/Echo.aspx"));
+                Assert.Equal("first", Get("http://localhost:" + ports[0] + "/"));
+                Assert.Equal("second", Get("http://localhost:" + ports[1] + "/"));
+                int exitCode;
+                Run(out exitCode, "/unregister", removed);
+                int third = Register("third", Guid.NewGuid().ToString());
+                Assert.Equal("third", Get("http://localhost:" + third + "/"));
+                Assert.Equal("second", Get("http://localhost:" + ports[1] + "/"));
+                Assert.Equal(WebExceptionStatus.ConnectFailure, Assert.Throws<WebException>(() => web.DownloadString("http://localhost:" + ports[0] + "/")).Status);
             }
             finally {
                 service.StandardInput.WriteLine();

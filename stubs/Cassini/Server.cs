@@ -1,11 +1,14 @@
 // Stand-in for the Cassini web server engine, a host program that can't be had here (Debian's xsp
 // does not start with this Mono). It serves one ASP.NET folder on a loopback port: an HttpListener
 // takes each request, and ASP.NET, hosted in the folder's own application domain, answers it.
-// The engine's assembly must be loadable from the folder's bin/, so Start copies it there.
+// The engine's assembly must be loadable from the folder's bin/, so Start copies it there when it
+// is missing or differs (a change in bin/ makes ASP.NET unload the folder's live applications).
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Net;
+using System.Runtime.Remoting;
 using System.Threading;
 using System.Web;
 using System.Web.Hosting;
@@ -39,7 +42,9 @@ namespace Cassini
             string engine = typeof(Server).Assembly.Location;
             string bin = Path.Combine(physicalPath, "bin");
             Directory.CreateDirectory(bin);
-            File.Copy(engine, Path.Combine(bin, Path.GetFileName(engine)), true);
+            string copy = Path.Combine(bin, Path.GetFileName(engine));
+            if (!File.Exists(copy) || !File.ReadAllBytes(copy).SequenceEqual(File.ReadAllBytes(engine)))
+                File.Copy(engine, copy, true);
             host = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), virtualPath, physicalPath);
             listener = new HttpListener();
             listener.Prefixes.Add(string.Format("http://127.0.0.1:{0}/", port));
@@ -84,7 +89,15 @@ namespace Cassini
                 }
                 MemoryStream body = new MemoryStream();
                 request.InputStream.CopyTo(body);
-                Reply reply = host.Process(request.HttpMethod, path, request.Url.Query.TrimStart('?'), headers.ToArray(), body.ToArray(), port);
+                Reply reply;
+                try {
+                    reply = host.Process(request.HttpMethod, path, request.Url.Query.TrimStart('?'), headers.ToArray(), body.ToArray(), port);
+                }
+                catch (Exception e) when (e is RemotingException || e is AppDomainUnloadedException) {
+                    // ASP.NET unloaded the application's domain (its web.config or bin/ changed): host it anew.
+                    host = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), virtualPath, physicalPath);
+                    reply = host.Process(request.HttpMethod, path, request.Url.Query.TrimStart('?'), headers.ToArray(), body.ToArray(), port);
+                }
                 context.Response.StatusCode = reply.Status;
                 foreach (string[] header in reply.Headers) {
                     if (string.Compare(header[0], "Content-Type", true) == 0) {

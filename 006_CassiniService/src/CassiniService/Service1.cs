@@ -15,6 +15,7 @@ using System.Security.Cryptography;
 using System.Security.Policy;
 using System.Security.Principal;
 using System.Runtime.Remoting;
+using System.Runtime.CompilerServices;
 using CassiniConfiguration;
 
 namespace CassiniService
@@ -280,6 +281,7 @@ namespace CassiniService
 		{
 			internal CassiniConfiguration.ApplicationEntry appConfiguration;
 			private volatile Cassini.Server server;
+			private bool stopped = false;
 
 			internal WebAppEntry(CassiniConfiguration.ApplicationEntry applicationConfiguration)
 			{
@@ -287,8 +289,14 @@ namespace CassiniService
 				server = null;
 			}
 
+			// Start and Stop of one entry take turns; an entry stopped before its start thread ran
+			// stays stopped.
+			[MethodImpl(MethodImplOptions.Synchronized)]
 			internal void Start()
 			{
+				if (stopped) {
+					return;
+				}
 				try {
 					server = new Cassini.Server(appConfiguration.Port, "/", appConfiguration.PhysicalPath, appConfiguration.DefaultDocument);
 					server.Start();
@@ -299,8 +307,10 @@ namespace CassiniService
 				}
 			}
 
+			[MethodImpl(MethodImplOptions.Synchronized)]
 			internal void Stop()
 			{
+				stopped = true;
 				if (server == null) {
 					EventLog.WriteEntry(EventSource, string.Format("Server object was discarded for Cassini web application [{0}, \"{1}\"].", appConfiguration.Port, appConfiguration.GetFriendlyName()), EventLogEntryType.Warning, 2);
 					return;
@@ -528,8 +538,9 @@ namespace CassiniService
 			// this problem.
 			do {
 				// Cleared before restarting, so an event arriving during the restart triggers one
-				// more pass. Each pass uses the metabase passed in the first event.
+				// more pass. Each pass uses the metabase as the file now stands.
 				reloadAgain = false;
+				metabase = CassiniConfiguration.Metabase.Load();
 				StringBuilder sb = new StringBuilder();
 				sb.Append("Cassini service restarts itself due to metabase change.\nMetabase Services:\n\n");
 				foreach (ApplicationEntry ae in metabase.Applications) {
