@@ -70,7 +70,7 @@ Public Class frmCustomSwitch
     ''' </summary>
     Public Function getParamBySwitch(ByVal manufacturer As String, ByVal [switch] As String) As String
 
-        Dim cFile As New IniFileReader(manufacturer & ".inf")
+        Dim cFile As New IniFileReader(UCase(manufacturer) & ".inf")
 
         pExtension = Split(cFile.GetIniValue([switch], "Extension"), "|")
         pDate = Split(cFile.GetIniValue([switch], "Date"), "|")
@@ -116,7 +116,7 @@ Public Class frmCustomSwitch
             If IsManufacturer Then
                 ' False comes both from Cancel on the prompt and from a model with no section, and
                 ' either keeps focus in the model box.
-                If Not GetModelFromInf(Me.txtManufacturer.Text & ".inf") Then
+                If Not GetModelFromInf(UCase(Me.txtManufacturer.Text) & ".inf") Then
                     e.Cancel = True
                 End If
             End If

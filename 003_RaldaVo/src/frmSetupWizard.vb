@@ -23,7 +23,10 @@ Public Class frmSetupWizard
         GetModelFromInf(Application.StartupPath & "\" & ComboBox1.SelectedItem & ".inf")
         ComboBox2.SelectedIndex = 0
 
-        GetDefaultComSettings(ComboBox1.SelectedItem, ComboBox2.SelectedItem)
+        Try
+            GetDefaultComSettings(ComboBox1.SelectedItem, ComboBox2.SelectedItem)
+        Catch ex As Exception
+        End Try
 
         getComPorts()
         setWebServerOptions()
@@ -341,8 +344,8 @@ Public Class frmSetupWizard
         Dim defComSettings
         Dim zINI As SMDRLib.IniFileReader = New SMDRLib.IniFileReader(Application.StartupPath & "\" & sManuf & ".inf")
         ' The COM value reads "baud,parity,databits,stopbits", for example "9600,0,8,1" (parity as
-        ' a list index). With fewer than four fields the indexing below throws. That is uncaught
-        ' during Load and ignored when the model changes.
+        ' a list index). With fewer than four fields the indexing below throws. That is ignored
+        ' during Load and when the model changes.
         defComSettings = Split(zINI.GetIniValue(sSwitch, "COM"), ",")
 
         ' On these drop-down lists, setting Text selects an item only when it matches one exactly.

@@ -500,8 +500,8 @@ Public Class frmSplash
             NotifyIcon1.Text = "RaldaVo " & strCOM
             MenuItem3.Text = "Start Data Collection"
         Else
-            startMain()
             MenuItem3.Text = "Stop Data Collection"
+            startMain()
         End If
 
     End Sub

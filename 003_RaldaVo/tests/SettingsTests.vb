@@ -16,7 +16,9 @@ Public Class SettingsTests
         AppFolder.Create()
         Environment.CurrentDirectory = Application.StartupPath
         File.Delete(strINI)
-        File.Delete("ACME.inf")
+        For Each custom As String In Directory.GetFiles(Application.StartupPath, "*.inf").Where(Function(f) Not f.EndsWith("PANASONIC.inf"))
+            File.Delete(custom)
+        Next
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "etc"))
         File.WriteAllText(Path.Combine(Application.StartupPath, "etc", "Login.aspx"), "")
 
@@ -131,25 +133,45 @@ Public Class SettingsTests
         Assert.DoesNotContain("Port=""8087""", registered)
     End Sub
 
-    <Fact>
-    Public Sub CustomSwitchIsSavedAndOfferedForEditing()
+    ''' <summary>Saves a switch definition with frmCustomSwitch: the field positions alone, no COM defaults.</summary>
+    Private Sub SaveCustomSwitch(ByVal manufacturer As String)
         Dim custom As New frmCustomSwitch
         custom.Show()
         Application.DoEvents()
-        custom.txtManufacturer.Text = "acme"
+        custom.txtManufacturer.Text = manufacturer
         custom.txtModel.Text = "x1"
         custom.txtExtStart.Text = "18"
         custom.txtExtLength.Text = "4"
         Using dialogs As New Dialogs(custom) With {.Answer = "Yes"}
             custom.Button1.PerformClick()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub WizardOpensWhenTheFirstSwitchDefinitionIsACustomOne()
+        ' The wizard starts on the first .inf the folder lists, an order the file system sets, so
+        ' names are tried until a custom one comes first.
+        Dim maker As Integer = 0
+        Do
+            maker += 1
+            SaveCustomSwitch("nec" & maker)
+        Loop Until New DirectoryInfo(strStartup).GetFiles("*.inf")(0).Name = "NEC" & maker & ".inf"
+        Dim wizard As frmSetupWizard = NewWizard()
+        Assert.True(wizard.Visible)
+        Assert.Equal("NEC" & maker, wizard.ComboBox1.Text)
+        Assert.Contains("PANASONIC", wizard.ComboBox1.Items.Cast(Of String))
+    End Sub
+
+    <Fact>
+    Public Sub CustomSwitchIsSavedAndOfferedForEditing()
+        SaveCustomSwitch("acme")
         Assert.Equal("18|4", New SMDRLib.IniFileReader("ACME.inf").GetIniValue("X1", "Extension"))
         Assert.Contains("ACME.inf", Directory.GetFiles(Application.StartupPath).Select(Function(f) Path.GetFileName(f)))
 
         Dim again As New frmCustomSwitch
         again.Show()
         Application.DoEvents()
-        again.txtManufacturer.Text = "ACME"
+        again.txtManufacturer.Text = "Acme"
         again.txtModel.Text = "X1"
         Using dialogs As New Dialogs(again)
             For Each box As String In {"txtManufacturer", "txtModel"}
