@@ -77,9 +77,9 @@ Public Class WebConsoleTests
         browser.Post("frmUsers.aspx", "DropDownList1", "INSTALLER", "txtNewUser", "carol", "Button3", "Add")
         Assert.Contains("UserID: carol has been created.", browser.Page)
 
-        browser.Post("frmUsers.aspx", "DropDownList1", "carol", "txtPassword", "secret", "DropDownList2", "1", "Button2", "Update")
+        browser.Post("frmUsers.aspx", "DropDownList1", "carol", "txtPassword", "ab#c#d", "DropDownList2", "1", "Button2", "Update")
         Assert.Contains("UserID: carol has been updated.", browser.Page)
-        Dim carol As Browser = New Browser(console).LogIn("carol", "secret")
+        Dim carol As Browser = New Browser(console).LogIn("carol", "ab#c#d")
         Assert.EndsWith("/Default.htm", carol.Address.AbsolutePath)
 
         browser.Post("frmUsers.aspx", "DropDownList1", "admin", "txtUserID", "admin", "Button1", "Delete")

@@ -1,8 +1,8 @@
 // Stand-in for ADO and the Jet engine (outside code that can't be had here): the members that
 // RaldaVo, SMDRLib and the web console call, doing the work on SQLite through Mono.Data.Sqlite.
 // The "mdb" named by Data Source= in the Jet connection string is a SQLite file. Jet SQL runs as
-// written: #date# literals become strings that smdrDate compares and sorts as dates (its column
-// is declared COLLATE JETDATE), and DELETE * FROM loses its star.
+// written: #date# literals outside quoted strings become strings that smdrDate compares and
+// sorts as dates (its column is declared COLLATE JETDATE), and DELETE * FROM loses its star.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -63,7 +63,8 @@ namespace ADODB
 
         internal Recordset Execute(string sql, List<Parameter> parameters)
         {
-            sql = Regex.Replace(sql, @"#([^#]*)#", "'$1'");
+            // A quoted string is passed over whole: a # inside it is text, as in Jet.
+            sql = Regex.Replace(sql, @"'(?:[^']|'')*'|#([^#]*)#", m => m.Groups[1].Success ? "'" + m.Groups[1].Value + "'" : m.Value);
             sql = Regex.Replace(sql, @"^\s*DELETE\s+\*\s+FROM", "DELETE FROM", RegexOptions.IgnoreCase);
             using (SqliteCommand command = new SqliteCommand(sql, connection))
             {
