@@ -150,12 +150,13 @@ Public Class SettingsTests
     <Fact>
     Public Sub WizardOpensWhenTheFirstSwitchDefinitionIsACustomOne()
         ' The wizard starts on the first .inf the folder lists, an order the file system sets, so
-        ' names are tried until a custom one comes first.
+        ' names are tried, one at a time, until a custom one comes first.
         Dim maker As Integer = 0
         Do
+            File.Delete("NEC" & maker & ".inf")
             maker += 1
             SaveCustomSwitch("nec" & maker)
-        Loop Until New DirectoryInfo(strStartup).GetFiles("*.inf")(0).Name = "NEC" & maker & ".inf"
+        Loop Until New DirectoryInfo(strStartup).GetFiles("*.inf")(0).Name = "NEC" & maker & ".inf" Or maker = 20
         Dim wizard As frmSetupWizard = NewWizard()
         Assert.True(wizard.Visible)
         Assert.Equal("NEC" & maker, wizard.ComboBox1.Text)
