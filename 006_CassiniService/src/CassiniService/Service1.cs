@@ -532,7 +532,6 @@ namespace CassiniService
 		private void OnMetabaseChangedAsyncHandler(object rawMetabase)
 		{
 			reloading = true;
-			CassiniConfiguration.Metabase metabase = (CassiniConfiguration.Metabase)rawMetabase;
 			// more then one change events may occur in very short time (while the configuration is being
 			// saved in a loop (like when changing registered apps using UI), so, the following loop solves 
 			// this problem.
@@ -540,7 +539,7 @@ namespace CassiniService
 				// Cleared before restarting, so an event arriving during the restart triggers one
 				// more pass. Each pass uses the metabase as the file now stands.
 				reloadAgain = false;
-				metabase = CassiniConfiguration.Metabase.Load();
+				CassiniConfiguration.Metabase metabase = CassiniConfiguration.Metabase.Load();
 				StringBuilder sb = new StringBuilder();
 				sb.Append("Cassini service restarts itself due to metabase change.\nMetabase Services:\n\n");
 				foreach (ApplicationEntry ae in metabase.Applications) {
