@@ -14,7 +14,7 @@ Public Class CollectionTests
 
     Private ReadOnly splash As frmSplash
     Private ReadOnly started As New List(Of System.Diagnostics.Process)
-    Private ReadOnly tcpPort As Integer = New CassiniConfiguration.Metabase().FindFreeTcpPort()
+    Private tcpPort As Integer
 
     Public Sub New()
         AppFolder.Create()
@@ -31,7 +31,7 @@ Public Class CollectionTests
     End Sub
 
     Private Function Start(ByVal program As String, ByVal arguments As String) As System.Diagnostics.Process
-        Start = System.Diagnostics.Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .WorkingDirectory = Application.StartupPath})
+        Start = System.Diagnostics.Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Application.StartupPath})
         started.Add(Start)
     End Function
 
@@ -110,12 +110,16 @@ Public Class CollectionTests
 
     <Fact>
     Public Sub TelnetRecordsAreStoredCleanedAndCollectionReconnectsAfterADrop()
-        Start("mono", "PBX.exe tcp " & tcpPort & " secret records.txt")
+        ' Another program may take the port found free before PBX binds it: PBX then ends, and a new port is tried.
+        Dim tries As Integer
+        Do
+            tcpPort = New CassiniConfiguration.Metabase().FindFreeTcpPort()
+            tries += 1
+        Loop While Start("mono", "PBX.exe tcp " & tcpPort & " secret records.txt").StandardOutput.ReadLine() Is Nothing And tries < 5
         Settings("/IP")
         Assert.Equal("RaldaVo TCP/IP:127.0.0.1", splash.NotifyIcon1.Text)
         splash.Telnet1.RemoteHost = "127.0.0.1"
 
-        Pump(Function() Not CassiniConfiguration.Metabase.IsPortFree(tcpPort))
         splash.Telnet1.Connected = True
         Pump(Function() IsConnected)
         Pump(Function() RowCount() = 4)

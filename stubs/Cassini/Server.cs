@@ -111,8 +111,13 @@ namespace Cassini
                 context.Response.OutputStream.Write(reply.Body, 0, reply.Body.Length);
             }
             catch (Exception e) {
-                context.Response.StatusCode = 500;
                 Console.Error.WriteLine(e);
+                try {
+                    context.Response.StatusCode = 500;
+                }
+                catch (Exception) {
+                    // Stop closed the listener and this response with it, or the answer had begun: only this request ends.
+                }
             }
             context.Response.Close();
         }
