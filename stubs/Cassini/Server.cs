@@ -1,6 +1,7 @@
 // Stand-in for the Cassini web server engine, a host program that can't be had here (Debian's xsp
-// does not start with this Mono). It serves one ASP.NET folder on a loopback port: an HttpListener
-// takes each request, and ASP.NET, hosted in the folder's own application domain, answers it.
+// does not start with this Mono). It serves one ASP.NET folder on a loopback port: a TcpListener
+// takes each HTTP request, and ASP.NET, hosted in the folder's own application domain, answers it.
+// (Mono's HttpListener ends the process when a client connects while it starts on a port.)
 // The engine's assembly must be loadable from the folder's bin/, so Start copies it there when it
 // is missing or differs (a change in bin/ makes ASP.NET unload the folder's live applications).
 using System;
@@ -8,7 +9,9 @@ using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Net;
+using System.Net.Sockets;
 using System.Runtime.Remoting;
+using System.Text;
 using System.Threading;
 using System.Web;
 using System.Web.Hosting;
@@ -21,7 +24,7 @@ namespace Cassini
         readonly string virtualPath;
         readonly string physicalPath;
         readonly string defaultDocument;
-        HttpListener listener;
+        TcpListener listener;
         Host host;
 
         public Server(int port, string virtualPath, string physicalPath, string defaultDocument)
@@ -46,9 +49,7 @@ namespace Cassini
             if (!File.Exists(copy) || !File.ReadAllBytes(copy).SequenceEqual(File.ReadAllBytes(engine)))
                 File.Copy(engine, copy, true);
             host = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), virtualPath, physicalPath);
-            listener = new HttpListener();
-            listener.Prefixes.Add(string.Format("http://127.0.0.1:{0}/", port));
-            listener.Prefixes.Add(string.Format("http://localhost:{0}/", port));
+            listener = new TcpListener(IPAddress.Loopback, port);
             listener.Start();
             Thread thread = new Thread(Listen);
             thread.IsBackground = true;
@@ -59,14 +60,14 @@ namespace Cassini
         public void Stop()
         {
             if (listener != null)
-                listener.Close();
+                listener.Stop();
         }
 
         void Listen()
         {
             try {
                 while (true) {
-                    ThreadPool.QueueUserWorkItem(Serve, listener.GetContext());
+                    ThreadPool.QueueUserWorkItem(Serve, listener.AcceptTcpClient());
                 }
             }
             catch (Exception) {
@@ -74,52 +75,72 @@ namespace Cassini
             }
         }
 
+        static string ReadLine(Stream stream)
+        {
+            StringBuilder line = new StringBuilder();
+            for (int b = stream.ReadByte(); b != '\n'; b = stream.ReadByte()) {
+                if (b < 0)
+                    throw new EndOfStreamException();
+                line.Append((char)b);
+            }
+            return line.ToString().TrimEnd('\r');
+        }
+
+        /// <summary>Answers one request on its own connection, then closes it.</summary>
         void Serve(object state)
         {
-            HttpListenerContext context = (HttpListenerContext)state;
-            HttpListenerRequest request = context.Request;
-            try {
-                string path = request.Url.AbsolutePath;
-                if (path.EndsWith("/") && File.Exists(Path.Combine(physicalPath + path, defaultDocument))) {
-                    path += defaultDocument;
-                }
-                List<string[]> headers = new List<string[]>();
-                foreach (string name in request.Headers.AllKeys) {
-                    headers.Add(new string[] { name, request.Headers[name] });
-                }
-                MemoryStream body = new MemoryStream();
-                request.InputStream.CopyTo(body);
+            using (TcpClient client = (TcpClient)state) {
+                NetworkStream stream = client.GetStream();
                 Reply reply;
                 try {
-                    reply = host.Process(request.HttpMethod, path, request.Url.Query.TrimStart('?'), headers.ToArray(), body.ToArray(), port);
+                    string[] requestLine = ReadLine(stream).Split(' ');
+                    List<string[]> headers = new List<string[]>();
+                    for (string line = ReadLine(stream); line.Length > 0; line = ReadLine(stream)) {
+                        int colon = line.IndexOf(':');
+                        headers.Add(new string[] { line.Substring(0, colon), line.Substring(colon + 1).Trim() });
+                    }
+                    if (headers.Exists(header => string.Compare(header[0], "Expect", true) == 0)) {
+                        stream.Write(Encoding.ASCII.GetBytes("HTTP/1.1 100 Continue\r\n\r\n"), 0, 25);
+                    }
+                    string[] length = headers.Find(header => string.Compare(header[0], "Content-Length", true) == 0);
+                    byte[] body = new BinaryReader(stream).ReadBytes(length == null ? 0 : int.Parse(length[1]));
+                    string path = requestLine[1].Split('?')[0];
+                    string query = requestLine[1].Substring(path.Length).TrimStart('?');
+                    if (path.EndsWith("/") && File.Exists(Path.Combine(physicalPath + path, defaultDocument))) {
+                        path += defaultDocument;
+                    }
+                    try {
+                        reply = host.Process(requestLine[0], path, query, headers.ToArray(), body, port);
+                    }
+                    catch (Exception e) when (e is RemotingException || e is AppDomainUnloadedException) {
+                        // ASP.NET unloaded the application's domain (its web.config or bin/ changed): host it anew.
+                        host = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), virtualPath, physicalPath);
+                        reply = host.Process(requestLine[0], path, query, headers.ToArray(), body, port);
+                    }
                 }
-                catch (Exception e) when (e is RemotingException || e is AppDomainUnloadedException) {
-                    // ASP.NET unloaded the application's domain (its web.config or bin/ changed): host it anew.
-                    host = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), virtualPath, physicalPath);
-                    reply = host.Process(request.HttpMethod, path, request.Url.Query.TrimStart('?'), headers.ToArray(), body.ToArray(), port);
+                catch (Exception e) {
+                    Console.Error.WriteLine(e);
+                    reply = new Reply();
+                    reply.Status = 500;
+                    reply.Body = new byte[0];
                 }
-                context.Response.StatusCode = reply.Status;
+                StringBuilder head = new StringBuilder();
+                head.AppendFormat("HTTP/1.1 {0} {1}\r\n", reply.Status, HttpWorkerRequest.GetStatusDescription(reply.Status));
                 foreach (string[] header in reply.Headers) {
-                    if (string.Compare(header[0], "Content-Type", true) == 0) {
-                        context.Response.ContentType = header[1];
-                    }
-                    else if (string.Compare(header[0], "Content-Length", true) != 0) {
-                        context.Response.Headers.Add(header[0], header[1]);
+                    if (string.Compare(header[0], "Content-Length", true) != 0 && string.Compare(header[0], "Connection", true) != 0) {
+                        head.AppendFormat("{0}: {1}\r\n", header[0], header[1]);
                     }
                 }
-                context.Response.ContentLength64 = reply.Body.Length;
-                context.Response.OutputStream.Write(reply.Body, 0, reply.Body.Length);
-            }
-            catch (Exception e) {
-                Console.Error.WriteLine(e);
+                head.AppendFormat("Content-Length: {0}\r\nConnection: close\r\n\r\n", reply.Body.Length);
                 try {
-                    context.Response.StatusCode = 500;
+                    byte[] headBytes = Encoding.UTF8.GetBytes(head.ToString());
+                    stream.Write(headBytes, 0, headBytes.Length);
+                    stream.Write(reply.Body, 0, reply.Body.Length);
                 }
-                catch (Exception) {
-                    // Stop closed the listener and this response with it, or the answer had begun: only this request ends.
+                catch (IOException) {
+                    // The client went away: only this request ends.
                 }
             }
-            context.Response.Close();
         }
     }
 
