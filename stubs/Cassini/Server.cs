@@ -100,7 +100,8 @@ namespace Cassini
                         headers.Add(new string[] { line.Substring(0, colon), line.Substring(colon + 1).Trim() });
                     }
                     if (headers.Exists(header => string.Compare(header[0], "Expect", true) == 0)) {
-                        stream.Write(Encoding.ASCII.GetBytes("HTTP/1.1 100 Continue\r\n\r\n"), 0, 25);
+                        byte[] proceed = Encoding.ASCII.GetBytes("HTTP/1.1 100 Continue\r\n\r\n");
+                        stream.Write(proceed, 0, proceed.Length);
                     }
                     string[] length = headers.Find(header => string.Compare(header[0], "Content-Length", true) == 0);
                     byte[] body = new BinaryReader(stream).ReadBytes(length == null ? 0 : int.Parse(length[1]));
