@@ -2,6 +2,8 @@
 // does not start with this Mono). It serves one ASP.NET folder on a loopback port: a TcpListener
 // takes each HTTP request, and ASP.NET, hosted in the folder's own application domain, answers it.
 // (Mono's HttpListener ends the process when a client connects while it starts on a port.)
+// One host is kept per folder and made under a lock (Mono's first domain creations race each other):
+// a restarted app reuses it, so restarts leave no domains behind; only an unloaded one is replaced.
 // The engine's assembly must be loadable from the folder's bin/, so Start copies it there when it
 // is missing or differs (a change in bin/ makes ASP.NET unload the folder's live applications).
 using System;
@@ -20,6 +22,7 @@ namespace Cassini
 {
     public class Server
     {
+        static readonly Dictionary<string, Host> hosts = new Dictionary<string, Host>();
         readonly int port;
         readonly string virtualPath;
         readonly string physicalPath;
@@ -48,12 +51,25 @@ namespace Cassini
             string copy = Path.Combine(bin, Path.GetFileName(engine));
             if (!File.Exists(copy) || !File.ReadAllBytes(copy).SequenceEqual(File.ReadAllBytes(engine)))
                 File.Copy(engine, copy, true);
-            host = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), virtualPath, physicalPath);
+            host = HostFor(null);
             listener = new TcpListener(IPAddress.Loopback, port);
             listener.Start();
             Thread thread = new Thread(Listen);
             thread.IsBackground = true;
             thread.Start();
+        }
+
+        /// <summary>The folder's host, made anew if it has none or if it is the one given (which ASP.NET unloaded).</summary>
+        Host HostFor(Host unloaded)
+        {
+            lock (hosts) {
+                Host found;
+                if (!hosts.TryGetValue(physicalPath, out found) || found == unloaded) {
+                    found = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), virtualPath, physicalPath);
+                    hosts[physicalPath] = found;
+                }
+                return found;
+            }
         }
 
         /// <summary>Also safe while Start has not finished: the service may restart its apps at any time.</summary>
@@ -110,12 +126,13 @@ namespace Cassini
                     if (path.EndsWith("/") && File.Exists(Path.Combine(physicalPath + path, defaultDocument))) {
                         path += defaultDocument;
                     }
+                    Host used = host;
                     try {
-                        reply = host.Process(requestLine[0], path, query, headers.ToArray(), body, port);
+                        reply = used.Process(requestLine[0], path, query, headers.ToArray(), body, port);
                     }
                     catch (Exception e) when (e is RemotingException || e is AppDomainUnloadedException) {
                         // ASP.NET unloaded the application's domain (its web.config or bin/ changed): host it anew.
-                        host = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), virtualPath, physicalPath);
+                        host = HostFor(used);
                         reply = host.Process(requestLine[0], path, query, headers.ToArray(), body, port);
                     }
                 }
