@@ -94,10 +94,11 @@ namespace SKCLLib
                 try
                 {
                     // count is read before removal, so it includes the helper about to be removed.
-                    int count = this.m_aEventSinkHelpers.Count;
+                    int count = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                     int index = 0;
-                    // With no helpers nothing is detached. Removing a delegate that was never
-                    // added also changes nothing.
+                    // With no helpers, or no list before the first add and after the last remove,
+                    // nothing is detached. Removing a delegate that was never added also changes
+                    // nothing.
                     if ((0 < count))
                     {
                         do
@@ -170,7 +171,7 @@ namespace SKCLLib
                 System.Threading.Monitor.Enter(this);
                 try
                 {
-                    int count = this.m_aEventSinkHelpers.Count;
+                    int count = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                     int index = 0;
                     if ((0 < count))
                     {
@@ -235,7 +236,7 @@ namespace SKCLLib
                 System.Threading.Monitor.Enter(this);
                 try
                 {
-                    int count = this.m_aEventSinkHelpers.Count;
+                    int count = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                     int index = 0;
                     if ((0 < count))
                     {
@@ -300,7 +301,7 @@ namespace SKCLLib
                 System.Threading.Monitor.Enter(this);
                 try
                 {
-                    int count = this.m_aEventSinkHelpers.Count;
+                    int count = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                     int index = 0;
                     if ((0 < count))
                     {
@@ -365,7 +366,7 @@ namespace SKCLLib
                 System.Threading.Monitor.Enter(this);
                 try
                 {
-                    int count = this.m_aEventSinkHelpers.Count;
+                    int count = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                     int index = 0;
                     if ((0 < count))
                     {
@@ -430,7 +431,7 @@ namespace SKCLLib
                 System.Threading.Monitor.Enter(this);
                 try
                 {
-                    int count = this.m_aEventSinkHelpers.Count;
+                    int count = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                     int index = 0;
                     if ((0 < count))
                     {
@@ -495,7 +496,7 @@ namespace SKCLLib
                 System.Threading.Monitor.Enter(this);
                 try
                 {
-                    int count = this.m_aEventSinkHelpers.Count;
+                    int count = ((this.m_aEventSinkHelpers == null) ? 0 : this.m_aEventSinkHelpers.Count);
                     int index = 0;
                     if ((0 < count))
                     {

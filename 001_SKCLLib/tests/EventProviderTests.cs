@@ -46,6 +46,7 @@ public class EventProviderTests
         _ILFileEvents_Event events = component.Events();
         _ILFileEvents_ErrorEventHandler first = () => heard.Add("first");
         _ILFileEvents_ErrorEventHandler second = () => heard.Add("second");
+        events.Error -= first;
         events.Error += first;
         events.Error += second;
         events.CPCheckFailed -= () => heard.Add("never added");
