@@ -80,9 +80,6 @@ Public Class DataHandler
                 ' file.
                 Dial = Dial & " " & Mid(message, 79, 10)
                 Code = ""
-            Else
-                Code = Right(Dial, 2)
-                Dial = Left(Dial, Len(Dial) - 2)
             End If
             Expr = Expr & "'" & SqlText(Mid(message, pTrunk(0), pTrunk(1))) & "', "
             Expr = Expr & "'" & SqlText(Dial) & "',"

@@ -46,7 +46,7 @@ Public Class DataHandlerTests
     <Fact>
     Public Sub DjmParserSplitsTheAccountCodeFromTheDial()
         handler.getParamBySwitch("", "PANASONIC", "KX-TDA100")
-        handler.SetSMDR_DJM("O" & Mid(Replace(Record, "<I>5551234  ", "55512347700 "), 2))
+        handler.SetSMDR_DJM("O" & Mid(Replace(Record, "<I>5551234  ", "555123477   "), 2))
         handler.SetSMDR_DJM("O" & Mid(Replace(Record, "<I>5551234  ", "7           "), 2))
         Dim stored As ADODB.Recordset = Rows("")
         Assert.Equal("5551234", stored("smdrDial").Value)
