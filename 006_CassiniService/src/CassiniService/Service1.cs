@@ -516,10 +516,12 @@ namespace CassiniService
 			StopKeepRunningThread();
 		}
 
+		[MethodImpl(MethodImplOptions.Synchronized)]
 		private void MetabaseChanged(Metabase metabase)
 		{
 			// reloadAgain coalesces bursts of change events. While it is set, further events are
-			// dropped, and only one async reload is queued at a time.
+			// dropped, and only one async reload is queued at a time. The reload decides under the
+			// same lock whether it ends, so an event never finds it ending and queues nothing.
 			if (reloadAgain) {
 				return;
 			}
@@ -547,9 +549,11 @@ namespace CassiniService
 				}
 				EventLog.WriteEntry(EventSource, sb.ToString(), EventLogEntryType.Information, 0);
 				RestartAllApps(metabase);
+				lock (this) {
+					reloading = reloadAgain;
+				}
 			}
-			while (reloadAgain);
-			reloading = false;
+			while (reloading);
 		}
 	}
 }
