@@ -15,6 +15,8 @@ if [ -z "${DISPLAY:-}" ]; then
 fi
 status=0
 LD_PRELOAD="$PWD/stubs/serialline/modemlines.so" mono "$runner" $(ls */tests/bin/Debug/net48/*.Tests.dll) -noshadow -parallel none -appdomains denied > .test-output.txt 2>&1 || status=$?
+# A test that ends the process (the program's End) leaves no summary: that fails the run.
+grep -q "TEST EXECUTION SUMMARY" .test-output.txt || status=1
 cat .test-output.txt
 passed=0; failed=0
 while read -r total errors failedHere; do

@@ -30,6 +30,7 @@ Module Global1
         On Error GoTo Validip_Failed
         If Left(TestAddress, 1) = "." Then Exit Function
         If Right(TestAddress, 1) = "." Then Exit Function
+        If InStr(TestAddress, "..") > 0 Then Exit Function
 
         For D = 1 To Len(TestAddress)
             C = Mid(TestAddress, D, 1)

@@ -25,8 +25,8 @@ Public Class frmCustomSwitch
     End Function
 
     ''' <summary>
-    ''' Returns True only when the model matches a section and the user chooses OK. The match is
-    ''' case-sensitive, and Save writes section names in upper case.
+    ''' Returns True only when the model matches a section and the user chooses OK. The match
+    ''' ignores case, as Save writes section names in upper case.
     ''' </summary>
     Private Function GetModelFromInf(ByVal FileName As String) As Boolean
         Dim cIni As New IniFileReader(FileName)
@@ -41,7 +41,7 @@ Public Class frmCustomSwitch
             StringItems.CopyTo(strArray, 0)
 
             For i = 0 To UBound(strArray)
-                If Me.txtModel.Text = strArray(i) Then
+                If UCase(Me.txtModel.Text) = UCase(strArray(i)) Then
                     ' OK loads the stored values and stops the search. Cancel returns False but
                     ' the loop keeps scanning.
                     Select Case MsgBox("A Definition File Already Exists For:" & txtManufacturer.Text & " " & Me.txtModel.Text & " Edit those settings ?", MsgBoxStyle.OKCancel, "Switch Exists")
@@ -70,7 +70,7 @@ Public Class frmCustomSwitch
     ''' </summary>
     Public Function getParamBySwitch(ByVal manufacturer As String, ByVal [switch] As String) As String
 
-        Dim cFile As New IniFileReader(UCase(manufacturer) & ".inf")
+        Dim cFile As New IniFileReader(strStartup & "\" & UCase(manufacturer) & ".inf")
 
         pExtension = Split(cFile.GetIniValue([switch], "Extension"), "|")
         pDate = Split(cFile.GetIniValue([switch], "Date"), "|")
@@ -116,7 +116,7 @@ Public Class frmCustomSwitch
             If IsManufacturer Then
                 ' False comes both from Cancel on the prompt and from a model with no section, and
                 ' either keeps focus in the model box.
-                If Not GetModelFromInf(UCase(Me.txtManufacturer.Text) & ".inf") Then
+                If Not GetModelFromInf(strStartup & "\" & UCase(Me.txtManufacturer.Text) & ".inf") Then
                     e.Cancel = True
                 End If
             End If
@@ -137,7 +137,7 @@ Public Class frmCustomSwitch
 
                     ' The manufacturer in the file name and the section name are upper-cased, so a
                     ' manufacturer or model typed in any case writes to the same entry.
-                    Dim cIni As New IniFileReader(UCase(Me.txtManufacturer.Text) & ".inf")
+                    Dim cIni As New IniFileReader(strStartup & "\" & UCase(Me.txtManufacturer.Text) & ".inf")
 
                     cIni.SetIniValue(UCase(Me.txtModel.Text), "Extension", Me.txtExtStart.Text & "|" & Me.txtExtLength.Text)
                     cIni.SetIniValue(UCase(Me.txtModel.Text), "Date", Me.txtDateStart.Text & "|" & Me.txtDateLength.Text)
@@ -146,7 +146,7 @@ Public Class frmCustomSwitch
                     cIni.SetIniValue(UCase(Me.txtModel.Text), "Duration", Me.txtDurStart.Text & "|" & Me.txtDurLength.Text)
                     cIni.SetIniValue(UCase(Me.txtModel.Text), "Code", Me.txtCodeStart.Text & "|" & Me.txtCodeLength.Text)
 
-                    cIni.XmlDoc.Save(UCase(Me.txtManufacturer.Text) & ".inf")
+                    cIni.XmlDoc.Save(strStartup & "\" & UCase(Me.txtManufacturer.Text) & ".inf")
 
                     cIni = Nothing
 

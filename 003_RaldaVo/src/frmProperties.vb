@@ -33,7 +33,7 @@ Public Class frmProperties
       ComboBox1.Text = objINI.GetIniValue("Switch", "Manufacturer")
       ' Models must be listed before ComboBox2.Text is set, or the saved model has no matching
       ' item.
-      GetModelFromInf(objINI.GetIniValue("Switch", "Manufacturer") & ".inf")
+      GetModelFromInf(Global1.strStartup & "\" & objINI.GetIniValue("Switch", "Manufacturer") & ".inf")
       ComboBox2.Text = objINI.GetIniValue("Switch", "Model")
 
       sPort = objINI.GetIniValue("Port", "Port")
@@ -249,7 +249,8 @@ Public Class frmProperties
       Dim procStart As New ProcessStartInfo
       procStart.FileName = "msiexec.exe"
       procStart.Arguments = "/quiet /i """ & sFileCassini & """"
-      Process.Start(procStart)
+      ' Waits for the installer, so the register step below finds the server it installed.
+      Process.Start(procStart).WaitForExit()
    End Sub
 
    Private Sub getComPorts()
@@ -469,7 +470,7 @@ Public Class frmProperties
 
    Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
       If isLoaded = True Then
-         GetModelFromInf(ComboBox1.SelectedItem & ".inf")
+         GetModelFromInf(Global1.strStartup & "\" & ComboBox1.SelectedItem & ".inf")
          ' Choosing the first model raises ComboBox2's change handler, which offers to load its
          ' default settings.
          ComboBox2.SelectedIndex = 0

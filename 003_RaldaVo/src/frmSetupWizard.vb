@@ -101,6 +101,8 @@ Public Class frmSetupWizard
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         setINI()
+        ' OK tells the caller that the settings were saved.
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 
@@ -133,17 +135,11 @@ Public Class frmSetupWizard
             Me.Cursor = Cursors.WaitCursor
             Try
                 If cWebServer.Text = "Cassini Web Server" Then
+                    ' InstallCassini returns when msiexec has ended. A server that is still
+                    ' missing then fails to start below, and the catch reports it.
                     If FileExists(sFileCassini) = False Then
                         InstallCassini()
                     End If
-                    ' msiexec is started without waiting, so the wizard polls for the server
-                    ' executable. There is no timeout: setup stays here until the file exists.
-                    While Not FileExists(sFileCassini)
-                        System.Threading.Thread.Sleep(500)
-                    End While
-                    ' Gives the installer another half second after the executable first appears,
-                    ' before it is registered.
-                    System.Threading.Thread.Sleep(500)
 
                 ElseIf InStr(cWebServer.Text, "IIS") Then '--Setup IIS
                     CreateIISVirtualDir("LocalHost", "RaldaVo", Application.StartupPath & "\etc")
@@ -196,7 +192,7 @@ Public Class frmSetupWizard
         p.FileName = "msiexec.exe"
         p.Arguments = "/quiet /i """ & cFile & """"
 
-        System.Diagnostics.Process.Start(p)
+        System.Diagnostics.Process.Start(p).WaitForExit()
 
 
     End Sub

@@ -26,6 +26,7 @@ Public Class frmSplash
     Dim PortAvailable As Boolean = False 'determine if the  rs232 comm port is available
     Dim strRS232 As String
     Dim chrRS232 As String
+    Dim strTelnet As String
     Dim strPort As String
     Dim strTCPPassword As String
     Dim strTCPHost As String
@@ -110,10 +111,12 @@ Public Class frmSplash
         Telnet1.Connected = True
 
         ' IsConnected is set by Telnet1_ConnectedEvent, which only runs while DoEvents pumps
-        ' messages. After 35 seconds without a connection the process ends.
+        ' messages. After 35 seconds without a connection the process ends, unless this is a
+        ' reconnect: Timer2 is then still running and tries again.
         While Not IsConnected
             Application.DoEvents()
             If Now > DateAdd(DateInterval.Second, 35, x) Then
+                If Timer2.Enabled Then Exit Sub
                 MsgBox("Error 012 - Could not connect to host: " & strTCPHost)
                 End
             End If
@@ -298,11 +301,11 @@ Public Class frmSplash
             IniFile = Nothing
             data1.getParamBySwitch("", Manufacturer, Model)
         Catch ex As Exception
-            ' Any failure reading the settings reopens the setup wizard. TopMost is dropped so the
-            ' dialog is not hidden behind the splash.
+            ' Any failure reading the settings reopens the setup wizard, and settings saved there
+            ' are then read again. TopMost is dropped so the dialog is not hidden behind the splash.
             frm = New frmSetupWizard
             Me.TopMost = False
-            frm.ShowDialog()
+            If frm.ShowDialog() = DialogResult.OK Then chkINI()
             Me.TopMost = True
             frm = Nothing
         End Try
@@ -535,18 +538,23 @@ Public Class frmSplash
         Try
             ' Each CR-separated piece is handled on its own. The login reply goes out before the
             ' piece itself is passed on, and "assword:" matches either case of the first letter.
-            i = Split(s, vbCr)
+            ' The piece after the last CR is a record still on its way: it waits in strTelnet for
+            ' the rest, unless it was a prompt, which is answered and dropped.
+            i = Split(strTelnet & s, vbCr)
 
             For intcnt = 0 To UBound(i)
                 If InStr(i(intcnt), "login:") Then
                     Telnet1.Send("smdr" & vbCr)
+                    i(intcnt) = ""
                 End If
                 If InStr(i(intcnt), "assword:") Then
                     Telnet1.Send(strTCPPassword & vbCr)
+                    i(intcnt) = ""
                 End If
                 'write the smdr data the phonebook class for processing.
-                WriteToFile(Clean(i(intcnt)))
+                If intcnt < UBound(i) Then WriteToFile(Clean(i(intcnt)))
             Next
+            strTelnet = i(UBound(i))
 
         Catch ex As Exception
             If LogToFile Then

@@ -137,5 +137,25 @@ Public Class CollectionTests
         Pump(Function() RowCount() = 7)
         Assert.False(splash.Timer2.Enabled)
         Pump(Function() splash.Timer2.Enabled)
+
+        ' A record that comes in two parts is stored whole.
+        Dim record As String = "12/16/2026 09:00 103 01 5557777              00:01'00 4000"
+        For Each part As String In {Left(record, 29), Mid(record, 30) & vbCr}
+            GetType(frmSplash).GetMethod("Telnet1_DataIn", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(splash, {splash.Telnet1, New AxTELNETLib._ITelnetEvents_DataInEvent(part)})
+        Next
+        Assert.Equal(8, RowCount())
+        stored = Rows()
+        For row As Integer = 1 To 7
+            stored.MoveNext()
+        Next
+        Assert.Equal({"103", "5557777", "4000"}, {stored("smdrExtension").Value, stored("smdrDial").Value, stored("smdrCode").Value})
+
+        ' The switch is still unreachable when Timer2 tries again: collection waits for its next try.
+        started.ForEach(Sub(process) process.Kill())
+        Using dialogs As New Dialogs(splash)
+            CallSplash("CollectTelnetData")
+            Assert.Empty(dialogs.Seen)
+        End Using
+        Assert.True(splash.Timer2.Enabled)
     End Sub
 End Class

@@ -109,6 +109,23 @@ Public Class SettingsTests
         Dim splash As frmSplash = SplashWithSettings()
         Assert.Equal("RaldaVo TCP/IP:127.0.0.1", splash.NotifyIcon1.Text)
         Assert.Equal(2300, splash.Telnet1.RemotePort)
+
+        ' A host name too long for the tray text fails the read: the wizard opens, and what it saves is read.
+        Dim ini As New SMDRLib.IniFileReader(strINI)
+        ini.SetIniValue("TCP", "Address", "switch-room-4.telephony.headquarters.example.internal")
+        ini.XmlDoc.Save(strINI)
+        Using finishWizard As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler finishWizard.Tick, Sub()
+                                              finishWizard.Stop()
+                                              Dim again As frmSetupWizard = Application.OpenForms.OfType(Of frmSetupWizard).Last()
+                                              again.Button1.PerformClick()
+                                              Finish(again, "8089")
+                                          End Sub
+            finishWizard.Start()
+            GetType(frmSplash).GetMethod("chkINI", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(splash, Nothing)
+        End Using
+        Assert.Equal("RaldaVo COM3,9600,0,8,1", splash.NotifyIcon1.Text)
+        Assert.Equal(8089, WebPort)
     End Sub
 
     <Fact>
@@ -118,10 +135,13 @@ Public Class SettingsTests
         Finish(wizard, "8087")
         Assert.NotEqual("", Registration("8087"))
 
+        ' Started from the Run key, the program's working folder is another one.
+        Environment.CurrentDirectory = Path.GetTempPath()
         Dim properties As New frmProperties
         properties.Show()
         Application.DoEvents()
         Assert.Equal({"PANASONIC", "KX-TDA100", "COM3", "9600", "8087"}, {properties.ComboBox1.Text, properties.ComboBox2.Text, properties.ComboPort.Text, properties.ComboBaud.Text, properties.txtWebServerPort.Text})
+        Assert.Contains("KX-TDA100", properties.ComboBox2.Items.Cast(Of String))
         properties.txtWebServerPort.Text = "8088"
         Using dialogs As New Dialogs(properties) With {.Answer = "Yes"}
             properties.Button2.PerformClick()
@@ -131,6 +151,27 @@ Public Class SettingsTests
         Dim registered As String = Registration("8088")
         Assert.Contains("ID=""04c33bcd-6445-4d57-b7f7-862b930e2983""", registered)
         Assert.DoesNotContain("Port=""8087""", registered)
+
+        ' Cassini chosen again where it is not installed: its installer, which takes a second, runs before the register.
+        Dim ini As New SMDRLib.IniFileReader(strINI)
+        ini.SetIniValue("Application", "WebServer", "Microsoft IIS 6.0")
+        ini.XmlDoc.Save(strINI)
+        Dim installed As String = Environment.GetEnvironmentVariable("ProgramFiles")
+        Dim installer As String = Path.Combine(installed, "msiexec.exe")
+        File.WriteAllText(installer, "#!/bin/sh" & vbLf & "sleep 1; mkdir '" & installed & "-new'; cp -r '" & installed & "/UltiDev' '" & installed & "-new/'" & vbLf)
+        System.Diagnostics.Process.Start("chmod", "+x " & installer).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", installed & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Environment.SetEnvironmentVariable("ProgramFiles", installed & "-new")
+        properties = New frmProperties
+        properties.Show()
+        Application.DoEvents()
+        properties.cWebServer.Text = "Cassini Web Server"
+        properties.txtWebServerPort.Text = "8090"
+        Using dialogs As New Dialogs(properties) With {.Answer = "Yes"}
+            properties.Button2.PerformClick()
+        End Using
+        Assert.Equal("Cassini Web Server", New SMDRLib.IniFileReader(strINI).GetIniValue("Application", "WebServer"))
+        Assert.NotEqual("", Registration("8090"))
     End Sub
 
     ''' <summary>Saves a switch definition with frmCustomSwitch: the field positions alone, no COM defaults.</summary>
@@ -165,15 +206,16 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub CustomSwitchIsSavedAndOfferedForEditing()
+        Environment.CurrentDirectory = Path.GetTempPath()
         SaveCustomSwitch("acme")
-        Assert.Equal("18|4", New SMDRLib.IniFileReader("ACME.inf").GetIniValue("X1", "Extension"))
+        Assert.Equal("18|4", New SMDRLib.IniFileReader(Path.Combine(Application.StartupPath, "ACME.inf")).GetIniValue("X1", "Extension"))
         Assert.Contains("ACME.inf", Directory.GetFiles(Application.StartupPath).Select(Function(f) Path.GetFileName(f)))
 
         Dim again As New frmCustomSwitch
         again.Show()
         Application.DoEvents()
         again.txtManufacturer.Text = "Acme"
-        again.txtModel.Text = "X1"
+        again.txtModel.Text = "x1"
         Using dialogs As New Dialogs(again)
             For Each box As String In {"txtManufacturer", "txtModel"}
                 GetType(frmCustomSwitch).GetMethod(box & "_Validating", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(again, {again, New ComponentModel.CancelEventArgs})

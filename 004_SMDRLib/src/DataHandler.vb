@@ -136,7 +136,7 @@ Public Class DataHandler
     End Function
 
     Public Function getParamBySwitch(ByVal message As String, ByVal manufacturer As String, ByVal switch As String) As String
-        Dim myIniReader As IniFileReader = New IniFileReader((manufacturer & ".inf"))
+        Dim myIniReader As IniFileReader = New IniFileReader((strStartup & "\" & manufacturer & ".inf"))
         ' Each setting is "start|length" split on "|": index 0 is the 1-based start passed to Mid,
         ' index 1 the length. This must run before setSMDR or SetSMDR_DJM; otherwise the position
         ' fields are Nothing, the insert throws and no row is stored.

@@ -11,6 +11,7 @@ Public Class DataHandlerTests
 
     <Fact>
     Public Sub RecordParsedByTheSwitchDefinitionIsStoredAndFoundByItsDay()
+        Environment.CurrentDirectory = IO.Path.GetTempPath()
         handler.getParamBySwitch("", "PANASONIC", "KX-TDA100")
         handler.setSMDR(Record, "PANASONIC")
 
