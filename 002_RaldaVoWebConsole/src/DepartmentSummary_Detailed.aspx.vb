@@ -53,16 +53,16 @@ Public Class DSummary
 
         Response.Write("<BR><BR><BR><BR><BR>")
         Response.Write("<font face=Tahoma size=2>")
-        Response.Write("Call Summary Data For: " & FromDate & " Through " & ToDate)
+        Response.Write("Call Summary Data For: " & Server.HtmlEncode(FromDate) & " Through " & Server.HtmlEncode(ToDate))
         Response.Write("<HR>")
         Response.Write("<BR>")
-        Response.Write("Calls By Department: " & Department)
+        Response.Write("Calls By Department: " & Server.HtmlEncode(Department))
         Response.Write("<HR>")
 
         SMDR.InitRecordNavigation()
         strSQL = "SELECT Department.Extension, Department.Name, Count(SMDR.smdrExtension) AS Total, SMDR.smdrType AS Type, Round(Avg(SMDR.smdrDuration),2) AS Average, Max(SMDR.smdrDuration) AS Longest "
         strSQL = strSQL & "FROM SMDR RIGHT JOIN Department ON SMDR.smdrExtension = Department.Extension "
-        strSQL = strSQL & "WHERE (((SMDR.smdrDate)>=#" & Replace(FromDate, "#", "") & " 00:00:00# And (SMDR.smdrDate)<=#" & Replace(ToDate, "#", "") & " 23:59:59#) AND ((Department.Department)='" & Replace(Department, "'", "''") & "')) "
+        strSQL = strSQL & "WHERE (((SMDR.smdrDate)>=#" & CDate(FromDate).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 00:00:00# And (SMDR.smdrDate)<=#" & CDate(ToDate).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 23:59:59#) AND ((Department.Department)='" & Replace(Department, "'", "''") & "')) "
         strSQL = strSQL & "GROUP BY Department.Department, Department.Extension, Department.Name, SMDR.smdrType;"
 
         rsSMDR = SMDR.cnnConnection.Execute(strSQL)

@@ -16,7 +16,7 @@ Public Class Departments
             Response.Write("<script>" & vbCrLf)
             Response.Write("parent.location.replace('login.aspx');")
             Response.Write("</script>")
-            Exit Sub
+            Response.End()
         End If
         If Not IsPostBack Then
             Call setDepartmentList()

@@ -70,6 +70,7 @@ Public Class ReportPDF
 				'Return the PDF file
 				filename5 = "incident_count_detailed.pdf"
 				stream5 = rpt_byExt_portrait.ExportToStream(CrystalDecisions.[Shared].ExportFormatType.PortableDocFormat)
+				cnSMDR.cnnConnection.Close()
 				With HttpContext.Current.Response
 					.ClearContent()
 					.ClearHeaders()
@@ -90,6 +91,7 @@ Public Class ReportPDF
 				'Return the PDF file
 				filename = "incident_count_detailed.pdf"
 				stream = rpt_byDate_landscape.ExportToStream(CrystalDecisions.[Shared].ExportFormatType.PortableDocFormat)
+				cnSMDR.cnnConnection.Close()
 				With HttpContext.Current.Response
 					.ClearContent()
 					.ClearHeaders()
@@ -111,6 +113,7 @@ Public Class ReportPDF
 				'Return the PDF file
 				filename7 = "incident_count_detailed.pdf"
 				stream7 = rpt_byACCT_portrait.ExportToStream(CrystalDecisions.[Shared].ExportFormatType.PortableDocFormat)
+				cnSMDR.cnnConnection.Close()
 				With HttpContext.Current.Response
 					.ClearContent()
 					.ClearHeaders()

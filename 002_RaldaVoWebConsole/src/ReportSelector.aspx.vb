@@ -52,6 +52,7 @@ Public Class ReportSelector
 			Response.Write("<script>" & vbCrLf)
 			Response.Write("parent.location.replace('login.aspx');")
 			Response.Write("</script>")
+			Response.End()
 		End If
 		If Not IsPostBack Then
 			TextFromDate.Text = DateAdd(DateInterval.Day, -7, Now()).ToShortDateString()
@@ -99,7 +100,7 @@ Public Class ReportSelector
 
 		Dim dateTo As Date = CDate(TextToDate.Text)
 		Dim dateFrom As Date = CDate(TextFromDate.Text)
-		Dim str_SQL As String = "Select * FROM SMDR WHERE smdrDATE >= #" & dateFrom & "# AND smdrDATE <= #" & DateAdd(DateInterval.Day, 1, dateTo) & "# "
+		Dim str_SQL As String = "Select * FROM SMDR WHERE smdrDATE >= #" & dateFrom.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# AND smdrDATE <= #" & DateAdd(DateInterval.Day, 1, dateTo).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# "
 
 		Select Case Dropdownlist2.SelectedValue
 			Case "Range"

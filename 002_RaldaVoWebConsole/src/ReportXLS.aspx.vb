@@ -59,9 +59,10 @@ Public Class ReportXLS
                 crReport.text = "Calls From: - " & Session("FromDate") & " through " & Session("ToDate")
                 Dim myByteArray As MemoryStream
                 Dim strFileName As String
-                strFileName = Date.Now().ToShortDateString() & ".xls"
+                strFileName = Replace(Date.Now().ToShortDateString(), "/", "-") & ".xls"
                 myByteArray = rptExt.ExportToStream(ExportFormatType.Excel)
 
+                data.cnnConnection.Close()
                 With HttpContext.Current.Response
                     .ClearContent()
                     .ClearHeaders()
@@ -79,9 +80,10 @@ Public Class ReportXLS
                 crReport.text = "Calls From: - " & Session("FromDate") & " through " & Session("ToDate")
                 Dim myByteArray As MemoryStream
                 Dim strFileName As String
-                strFileName = Date.Now().ToShortDateString() & ".xls"
+                strFileName = Replace(Date.Now().ToShortDateString(), "/", "-") & ".xls"
                 myByteArray = rptDate.ExportToStream(ExportFormatType.Excel)
 
+                data.cnnConnection.Close()
                 With HttpContext.Current.Response
                     .ClearContent()
                     .ClearHeaders()
@@ -99,9 +101,10 @@ Public Class ReportXLS
                 crReport.text = "Calls From: - " & Session("FromDate") & " through " & Session("ToDate")
                 Dim myByteArray As MemoryStream
                 Dim strFileName As String
-                strFileName = Date.Now().ToShortDateString() & ".xls"
+                strFileName = Replace(Date.Now().ToShortDateString(), "/", "-") & ".xls"
                 myByteArray = rptAcct.ExportToStream(ExportFormatType.Excel)
 
+                data.cnnConnection.Close()
                 With HttpContext.Current.Response
                     .ClearContent()
                     .ClearHeaders()

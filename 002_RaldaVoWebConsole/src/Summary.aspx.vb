@@ -32,7 +32,7 @@ Public Class Summary
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         sFromDate = Request.QueryString("SummaryDate")
-        If sFromDate = "" Then
+        If Not IsDate(sFromDate) Then
             sFromDate = Date.Now.ToShortDateString()
         End If
 
@@ -57,7 +57,7 @@ Public Class Summary
         Dim CR As String
         Dim sDateRestriction As String
 
-        sDateRestriction = "smdrDate >= #" & FromDate & " 00:00:00# AND smdrDate <=#" & ToDate & " 23:59:59# "
+        sDateRestriction = "smdrDate >= #" & FromDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 00:00:00# AND smdrDate <=#" & ToDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 23:59:59# "
         
         SQL = "SELECT SMDR.smdrType, Count(SMDR.smdrExtension) AS CountOfsmdrExtension, Round(Avg(SMDR.smdrDuration),2) AS Average, Max(SMDR.smdrDuration) AS Longest "
         SQL = SQL & "FROM(SMDR) "

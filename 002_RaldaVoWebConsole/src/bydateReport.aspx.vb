@@ -77,7 +77,10 @@ Public Class WebForm1
             Session("ToDate") = System.DateTime.Now.ToShortDateString
             Session("strSORT") = "EXT"
             dTo = Session("ToDate")
-            str_SQL = "Select * FROM SMDR WHERE smdrDATE >= #" & Session("FromDate") & "# AND smdrDATE <= #" & DateAdd(DateInterval.Day, 1, dTo) & "# ORDER BY smdrExtension"
+            str_SQL = "Select * FROM SMDR WHERE smdrDATE >= #" & CDate(Session("FromDate")).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# AND smdrDATE <= #" & DateAdd(DateInterval.Day, 1, dTo).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# ORDER BY smdrExtension"
+            strFromDate = Session("FromDate")
+            strToDate = Session("ToDate")
+            strSort = Session("strSORT")
         End If
 
         'call initReport with this SQL if you are assigning it in this page, else it will be sent from the calling page

@@ -46,12 +46,14 @@ Public Class frmUsers
             Response.Write("<script>" & vbCrLf)
             Response.Write("parent.location.replace('login.aspx');")
             Response.Write("</script>")
+            Response.End()
         End If
 
         If Session("LoginLevel") < 1 Then
             Response.Write("<script>" & vbCrLf)
             Response.Write("parent.location.replace('login.aspx');")
             Response.Write("</script>")
+            Response.End()
         End If
 
         If Not IsPostBack Then
@@ -127,7 +129,7 @@ Public Class frmUsers
 #Region " Delete User From SQL(s) "
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        If txtUserID.Text = "INSTALLER" Or txtUserID.Text = "admin" Then
+        If DropDownList1.SelectedValue = "INSTALLER" Or DropDownList1.SelectedValue = "admin" Then
             Label7.Text = "You can not delete the accounts INSTALLER or admin"
             Exit Sub
         End If
@@ -192,6 +194,7 @@ Public Class frmUsers
             Label7.Text = "UserID: " & strNewUser & " has been created."
             Call setUserListFromSQL()
             Me.DropDownList1.SelectedValue = strNewUser
+            getUserFromSQL()
             Me.txtNewUser.Text = ""
 
         Catch ex As Exception

@@ -57,13 +57,42 @@ Public Class ReportTests
         Assert.Equal("application/xls", browser.ContentType)
         Assert.Contains("<td>5551234</td>", browser.Page)
         Assert.DoesNotContain("5559999", browser.Page)
+        Assert.Equal(0, console.DatabaseHandles())
     End Sub
 
     <Fact>
     Public Sub ExportsWithoutAQueryInTheSessionSendNoReport()
         Dim browser As Browser = New Browser(console).LogIn("admin", "admin")
+        Assert.Contains("Calls By Extension: - " & Date.Now.AddDays(-7).ToShortDateString() & " through", browser.Get("WebForm1.aspx"))
         Assert.DoesNotContain("%PDF", browser.Get("ReportPDF.aspx"))
         Assert.StartsWith("text/html", browser.ContentType)
         Assert.DoesNotContain("<table", browser.Get("ReportXLS.aspx"))
+    End Sub
+End Class
+
+''' <summary>The dates that a server with a day-first culture reads from its users, in the queries, which read them month first.</summary>
+Public Class DayFirstReportTests
+    Implements IClassFixture(Of DayFirstWebConsole)
+
+    Private ReadOnly console As WebConsole
+
+    Public Sub New(ByVal console As DayFirstWebConsole)
+        Me.console = console
+    End Sub
+
+    <Fact>
+    Public Sub ReportAndSummariesOfADayWrittenDayFirst()
+        Dim browser As Browser = New Browser(console).LogIn("admin", "admin")
+        browser.Get("ReportSelector.aspx")
+        browser.Post("ReportSelector.aspx", "__EVENTTARGET", "Button4", "__EVENTARGUMENT", "", "TextFromDate", "15/12/2026", "TextToDate", "15/12/2026",
+                     "Dropdownlist2", "Else", "txtFromExt", "", "txtToExt", "", "dListSort", "EXT")
+        browser.Get("WebForm1.aspx")
+        Assert.Contains("Extension 102 12/15/2026 11:00", browser.Text())
+        Assert.DoesNotContain("12/14/2026", browser.Text())
+
+        browser.Get("Summary.aspx?SummaryDate=15%2f12%2f2026")
+        Assert.Contains("All Calls Type Total Avg Long I 1 2.5 2.5 O 2 2.5 4 ", browser.Text())
+        browser.Get("DSummary.aspx?FromDate=15%2f12%2f2026&ToDate=15%2f12%2f2026&Department=Sales")
+        Assert.Contains("101 &nbsp&nbspAnn Type Total Avg Long I 1 2.5 2.5 O 1 4 4", browser.Text())
     End Sub
 End Class

@@ -14,6 +14,11 @@ Public Class WebConsole
     Private ReadOnly server As Process
 
     Public Sub New()
+        Me.New(Nothing)
+    End Sub
+
+    ''' <summary>language: the server's LANG, which sets the culture its pages write and read dates in.</summary>
+    Protected Sub New(ByVal language As String)
         Dim folder As String = AppFolder.Create()
         Dim site As String = Path.Combine(folder, "etc")
         Dim source As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(WebConsole).Assembly.Location), "../../../../src"))
@@ -40,12 +45,28 @@ Public Class WebConsole
         start.UseShellExecute = False
         start.RedirectStandardInput = True
         start.RedirectStandardOutput = True
+        If language IsNot Nothing Then start.EnvironmentVariables("LANG") = language
         server = Process.Start(start)
     End Sub
+
+    ''' <summary>How many files the server holds open on db1.mdb.</summary>
+    Public Function DatabaseHandles() As Integer
+        Dim list As Process = Process.Start(New ProcessStartInfo("ls", "-l /proc/" & server.Id & "/fd") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Return Regex.Matches(list.StandardOutput.ReadToEnd(), "db1\.mdb").Count
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         server.StandardInput.WriteLine()
         server.WaitForExit(20000)
+    End Sub
+End Class
+
+''' <summary>The web console on a server whose culture writes dates day first.</summary>
+Public Class DayFirstWebConsole
+    Inherits WebConsole
+
+    Public Sub New()
+        MyBase.New("en_GB.UTF-8")
     End Sub
 End Class
 

@@ -26,10 +26,10 @@ Public Class WebConsoleTests
     <Fact>
     Public Sub PagesSendAUserWithoutASessionBackToLogin()
         Dim browser As New Browser(console)
-        Assert.Contains(SentBackToLogin, browser.Get("ReportSelector.aspx"))
-        Assert.Contains(SentBackToLogin, browser.Get("frmUsers.aspx"))
-        Assert.Contains(SentBackToLogin, browser.Get("Departments.aspx"))
-        Assert.DoesNotContain("Sales", browser.Page)
+        For Each page As String In {"ReportSelector.aspx", "frmUsers.aspx", "Departments.aspx"}
+            Assert.Contains(SentBackToLogin, browser.Get(page))
+            Assert.DoesNotContain("<form", browser.Page)
+        Next
     End Sub
 
     <Fact>
@@ -44,6 +44,12 @@ Public Class WebConsoleTests
 
         browser.Get("DSummary.aspx?FromDate=12%2f15%2f2026&ToDate=12%2f15%2f2026&Department=Sales")
         Assert.Contains("101 &nbsp&nbspAnn Type Total Avg Long I 1 2.5 2.5 O 1 4 4 102 &nbsp&nbspBob Type Total Avg Long O 1 1 1", browser.Text())
+        Assert.Contains("Calls By Department: R&amp;D", browser.Get("DSummary.aspx?FromDate=12%2f15%2f2026&ToDate=12%2f15%2f2026&Department=R%26D"))
+
+        ' A date that is no date shows the day's summary, as no date does.
+        browser.Get("Summary.aspx?SummaryDate=someday")
+        Assert.Contains("All Calls Type Total Avg Long", browser.Text())
+        Assert.Contains("value=""" & Date.Now.ToShortDateString() & """", browser.Page)
     End Sub
 
     <Fact>
@@ -76,6 +82,7 @@ Public Class WebConsoleTests
         Assert.Contains("Please enter a UserID to add.", browser.Page)
         browser.Post("frmUsers.aspx", "DropDownList1", "INSTALLER", "txtNewUser", "carol", "Button3", "Add")
         Assert.Contains("UserID: carol has been created.", browser.Page)
+        Assert.Matches("value=""carol""[^>]*name=""txtUserID""", browser.Page)
 
         browser.Post("frmUsers.aspx", "DropDownList1", "carol", "txtPassword", "ab#c#d", "DropDownList2", "1", "Button2", "Update")
         Assert.Contains("UserID: carol has been updated.", browser.Page)
@@ -97,6 +104,7 @@ Public Class WebConsoleTests
         Dim dave As Browser = New Browser(console).LogIn("dave", "1234")
         Assert.EndsWith("/Default.htm", dave.Address.AbsolutePath)
         Assert.Contains(SentBackToLogin, dave.Get("frmUsers.aspx"))
+        Assert.DoesNotContain("<form", dave.Page)
         Assert.Contains(SentBackToLogin, dave.Get("Departments.aspx"))
         Assert.DoesNotContain("Departments.aspx", dave.Get("Summary.aspx"))
     End Sub
