@@ -62,7 +62,7 @@ Public Class DSummary
         SMDR.InitRecordNavigation()
         strSQL = "SELECT Department.Extension, Department.Name, Count(SMDR.smdrExtension) AS Total, SMDR.smdrType AS Type, Round(Avg(SMDR.smdrDuration),2) AS Average, Max(SMDR.smdrDuration) AS Longest "
         strSQL = strSQL & "FROM SMDR RIGHT JOIN Department ON SMDR.smdrExtension = Department.Extension "
-        strSQL = strSQL & "WHERE (((SMDR.smdrDate)>=#" & CDate(FromDate).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 00:00:00# And (SMDR.smdrDate)<=#" & CDate(ToDate).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 23:59:59#) AND ((Department.Department)='" & Replace(Department, "'", "''") & "')) "
+        strSQL = strSQL & "WHERE (((SMDR.smdrDate)>=#" & SMDRData.JetDate(CDate(FromDate)) & " 00:00:00# And (SMDR.smdrDate)<=#" & SMDRData.JetDate(CDate(ToDate)) & " 23:59:59#) AND ((Department.Department)='" & Replace(Department, "'", "''") & "')) "
         strSQL = strSQL & "GROUP BY Department.Department, Department.Extension, Department.Name, SMDR.smdrType;"
 
         rsSMDR = SMDR.cnnConnection.Execute(strSQL)

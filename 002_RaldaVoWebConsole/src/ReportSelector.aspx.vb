@@ -100,7 +100,7 @@ Public Class ReportSelector
 
 		Dim dateTo As Date = CDate(TextToDate.Text)
 		Dim dateFrom As Date = CDate(TextFromDate.Text)
-		Dim str_SQL As String = "Select * FROM SMDR WHERE smdrDATE >= #" & dateFrom.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# AND smdrDATE <= #" & DateAdd(DateInterval.Day, 1, dateTo).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# "
+		Dim str_SQL As String = "Select * FROM SMDR WHERE smdrDATE >= #" & SMDRData.JetDate(dateFrom) & "# AND smdrDATE <= #" & SMDRData.JetDate(DateAdd(DateInterval.Day, 1, dateTo)) & "# "
 
 		Select Case Dropdownlist2.SelectedValue
 			Case "Range"

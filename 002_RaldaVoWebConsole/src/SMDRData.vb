@@ -74,6 +74,11 @@ Public Class SMDRData
         
     End Function
     
+    ''' <summary>A date as a Jet #date# literal reads it: month first, whatever the server's culture.</summary>
+    Public Shared Function JetDate(ByVal value As Date) As String
+        Return value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     Private Function GetAppPathFromRegistry() As String
         Dim regKey As RegistryKey
         

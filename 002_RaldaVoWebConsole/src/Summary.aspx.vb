@@ -57,7 +57,7 @@ Public Class Summary
         Dim CR As String
         Dim sDateRestriction As String
 
-        sDateRestriction = "smdrDate >= #" & FromDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 00:00:00# AND smdrDate <=#" & ToDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 23:59:59# "
+        sDateRestriction = "smdrDate >= #" & SMDRData.JetDate(FromDate) & " 00:00:00# AND smdrDate <=#" & SMDRData.JetDate(ToDate) & " 23:59:59# "
         
         SQL = "SELECT SMDR.smdrType, Count(SMDR.smdrExtension) AS CountOfsmdrExtension, Round(Avg(SMDR.smdrDuration),2) AS Average, Max(SMDR.smdrDuration) AS Longest "
         SQL = SQL & "FROM(SMDR) "

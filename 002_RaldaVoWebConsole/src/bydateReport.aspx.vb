@@ -77,7 +77,7 @@ Public Class WebForm1
             Session("ToDate") = System.DateTime.Now.ToShortDateString
             Session("strSORT") = "EXT"
             dTo = Session("ToDate")
-            str_SQL = "Select * FROM SMDR WHERE smdrDATE >= #" & CDate(Session("FromDate")).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# AND smdrDATE <= #" & DateAdd(DateInterval.Day, 1, dTo).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "# ORDER BY smdrExtension"
+            str_SQL = "Select * FROM SMDR WHERE smdrDATE >= #" & SMDRData.JetDate(CDate(Session("FromDate"))) & "# AND smdrDATE <= #" & SMDRData.JetDate(DateAdd(DateInterval.Day, 1, dTo)) & "# ORDER BY smdrExtension"
             strFromDate = Session("FromDate")
             strToDate = Session("ToDate")
             strSort = Session("strSORT")

@@ -12,9 +12,14 @@ Public Class ReportTests
 
     ''' <summary>Picks 12/15/2026 on the selector and views the report, as the frames do.</summary>
     Private Function Report(ByVal extensions As String, ByVal fromExtension As String, ByVal toExtension As String, ByVal sort As String) As Browser
+        Return Report(console, "12/15/2026", extensions, fromExtension, toExtension, sort)
+    End Function
+
+    ''' <summary>Picks the day, as the server's culture writes it, on the selector and views the report, as the frames do.</summary>
+    Friend Shared Function Report(ByVal console As WebConsole, ByVal day As String, ByVal extensions As String, ByVal fromExtension As String, ByVal toExtension As String, ByVal sort As String) As Browser
         Report = New Browser(console).LogIn("admin", "admin")
         Report.Get("ReportSelector.aspx")
-        Report.Post("ReportSelector.aspx", "__EVENTTARGET", "Button4", "__EVENTARGUMENT", "", "TextFromDate", "12/15/2026", "TextToDate", "12/15/2026",
+        Report.Post("ReportSelector.aspx", "__EVENTTARGET", "Button4", "__EVENTARGUMENT", "", "TextFromDate", day, "TextToDate", day,
                     "Dropdownlist2", extensions, "txtFromExt", fromExtension, "txtToExt", toExtension, "dListSort", sort)
         Assert.Contains("window.open('Loading.aspx','main');", Report.Page)
         Assert.Contains("window.open('WebForm1.aspx','main');", Report.Get("Loading.aspx"))
@@ -82,11 +87,7 @@ Public Class DayFirstReportTests
 
     <Fact>
     Public Sub ReportAndSummariesOfADayWrittenDayFirst()
-        Dim browser As Browser = New Browser(console).LogIn("admin", "admin")
-        browser.Get("ReportSelector.aspx")
-        browser.Post("ReportSelector.aspx", "__EVENTTARGET", "Button4", "__EVENTARGUMENT", "", "TextFromDate", "15/12/2026", "TextToDate", "15/12/2026",
-                     "Dropdownlist2", "Else", "txtFromExt", "", "txtToExt", "", "dListSort", "EXT")
-        browser.Get("WebForm1.aspx")
+        Dim browser As Browser = ReportTests.Report(console, "15/12/2026", "Else", "", "", "EXT")
         Assert.Contains("Extension 102 12/15/2026 11:00", browser.Text())
         Assert.DoesNotContain("12/14/2026", browser.Text())
 
