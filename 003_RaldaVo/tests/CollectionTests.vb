@@ -151,7 +151,9 @@ Public Class CollectionTests
         Assert.Equal({"103", "5557777", "4000"}, {stored("smdrExtension").Value, stored("smdrDial").Value, stored("smdrCode").Value})
 
         ' The switch is still unreachable when Timer2 tries again: collection waits for its next try.
+        ' PBX has ended before the try, so its port refuses the connection.
         started.ForEach(Sub(process) process.Kill())
+        started.ForEach(Sub(process) process.WaitForExit())
         Using dialogs As New Dialogs(splash)
             CallSplash("CollectTelnetData")
             Assert.Empty(dialogs.Seen)
