@@ -30,28 +30,11 @@ namespace SKCLLib
         private void Init()
         {
             System.Runtime.InteropServices.UCOMIConnectionPoint tp = null;
-            System.Guid g;
             // The connection point is looked up by this interface identifier. It must match the
             // source interface that the sink helper implements.
-            g = new System.Guid(new byte[] {
-                    106,
-                    185,
-                    63,
-                    248,
-                    129,
-                    217,
-                    210,
-                    17,
-                    168,
-                    10,
-                    0,
-                    16,
-                    75,
-                    241,
-                    145,
-                    164});
+            System.Guid g = typeof(_ILFileEvents).GUID;
             this.m_ConnectionPointContainer.FindConnectionPoint(ref g, out tp);
-            this.m_ConnectionPoint = ((System.Runtime.InteropServices.UCOMIConnectionPoint)(tp));
+            this.m_ConnectionPoint = tp;
             this.m_aEventSinkHelpers = new System.Collections.ArrayList();
         }
         

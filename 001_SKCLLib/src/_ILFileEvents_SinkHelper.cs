@@ -41,8 +41,8 @@ namespace SKCLLib
 		/// <summary>
 		/// Both integers are passed on unchanged. The handler alone decides what they mean.
 		/// </summary>
-		public void Trigger(int a, int b) {
-			if (m_TriggerDelegate != null) m_TriggerDelegate(a, b);
+		public void Trigger(int event_num, int event_data) {
+			if (m_TriggerDelegate != null) m_TriggerDelegate(event_num, event_data);
 		}
 		public void TimerExpired() {
 			if (m_TimerExpiredDelegate != null) m_TimerExpiredDelegate();
@@ -53,8 +53,8 @@ namespace SKCLLib
 		public void Expired() {
 			if (m_ExpiredDelegate != null) m_ExpiredDelegate();
 		}
-		public void StatusChanged(bool a) {
-			if (m_StatusChangedDelegate != null) m_StatusChangedDelegate(a);
+		public void StatusChanged(bool startup) {
+			if (m_StatusChangedDelegate != null) m_StatusChangedDelegate(startup);
 		}
 	}
 }
