@@ -41,16 +41,16 @@ Public Class ReportPDF
 		Dim rsTemp As ADODB.Recordset
 		Dim rptTemp As Object
 		Dim rpt_byExt_portrait As ByExtReport1
-		Dim stream5 As MemoryStream
-		Dim filename5 As String
+		Dim streamExt As MemoryStream
+		Dim filenameExt As String
 		Dim rpt_byDate_landscape As ByDateReport1
 		Dim stream As MemoryStream
 		Dim filename As String
 
 		Dim rpt_byACCT_portrait As ByAcctReport1
-		Dim stream7 As MemoryStream
+		Dim streamAcct As MemoryStream
 
-		Dim filename7 As String
+		Dim filenameAcct As String
 
 		cnSMDR.InitRecordNavigation()
 
@@ -68,15 +68,15 @@ Public Class ReportPDF
 				rptTemp.text = "Calls From: - " & Session("FromDate") & " through " & Session("ToDate")
 
 				'Return the PDF file
-				filename5 = "incident_count_detailed.pdf"
-				stream5 = rpt_byExt_portrait.ExportToStream(CrystalDecisions.[Shared].ExportFormatType.PortableDocFormat)
+				filenameExt = "incident_count_detailed.pdf"
+				streamExt = rpt_byExt_portrait.ExportToStream(CrystalDecisions.[Shared].ExportFormatType.PortableDocFormat)
 				cnSMDR.cnnConnection.Close()
 				With HttpContext.Current.Response
 					.ClearContent()
 					.ClearHeaders()
 					.ContentType = "application/pdf"
-					.AddHeader("Content-Disposition", "inline; filename=" & filename5)
-					.BinaryWrite(stream5.ToArray())
+					.AddHeader("Content-Disposition", "inline; filename=" & filenameExt)
+					.BinaryWrite(streamExt.ToArray())
 					.[End]()
 				End With
 
@@ -111,15 +111,15 @@ Public Class ReportPDF
 				rptTemp.text = "Calls From: - " & Session("FromDate") & " through " & Session("ToDate")
 
 				'Return the PDF file
-				filename7 = "incident_count_detailed.pdf"
-				stream7 = rpt_byACCT_portrait.ExportToStream(CrystalDecisions.[Shared].ExportFormatType.PortableDocFormat)
+				filenameAcct = "incident_count_detailed.pdf"
+				streamAcct = rpt_byACCT_portrait.ExportToStream(CrystalDecisions.[Shared].ExportFormatType.PortableDocFormat)
 				cnSMDR.cnnConnection.Close()
 				With HttpContext.Current.Response
 					.ClearContent()
 					.ClearHeaders()
 					.ContentType = "application/pdf"
-					.AddHeader("Content-Disposition", "inline; filename=" & filename7)
-					.BinaryWrite(stream7.ToArray())
+					.AddHeader("Content-Disposition", "inline; filename=" & filenameAcct)
+					.BinaryWrite(streamAcct.ToArray())
 					.[End]()
 				End With
 

@@ -57,10 +57,10 @@ Public Class ReportXLS
 
                 crReport = rptExt.ReportDefinition.ReportObjects("Comment")
                 crReport.text = "Calls From: - " & Session("FromDate") & " through " & Session("ToDate")
-                Dim myByteArray As MemoryStream
+                Dim myStream As MemoryStream
                 Dim strFileName As String
                 strFileName = Replace(Date.Now().ToShortDateString(), "/", "-") & ".xls"
-                myByteArray = rptExt.ExportToStream(ExportFormatType.Excel)
+                myStream = rptExt.ExportToStream(ExportFormatType.Excel)
 
                 data.cnnConnection.Close()
                 With HttpContext.Current.Response
@@ -68,7 +68,7 @@ Public Class ReportXLS
                     .ClearHeaders()
                     .ContentType = "application/xls"
                     .AddHeader("Content-Disposition", "inline; filename=" & strFileName)
-                    .BinaryWrite(myByteArray.ToArray)
+                    .BinaryWrite(myStream.ToArray)
                     .End()
                 End With
 
@@ -78,10 +78,10 @@ Public Class ReportXLS
 
                 crReport = rptDate.ReportDefinition.ReportObjects("Comment")
                 crReport.text = "Calls From: - " & Session("FromDate") & " through " & Session("ToDate")
-                Dim myByteArray As MemoryStream
+                Dim myStream As MemoryStream
                 Dim strFileName As String
                 strFileName = Replace(Date.Now().ToShortDateString(), "/", "-") & ".xls"
-                myByteArray = rptDate.ExportToStream(ExportFormatType.Excel)
+                myStream = rptDate.ExportToStream(ExportFormatType.Excel)
 
                 data.cnnConnection.Close()
                 With HttpContext.Current.Response
@@ -89,7 +89,7 @@ Public Class ReportXLS
                     .ClearHeaders()
                     .ContentType = "application/xls"
                     .AddHeader("Content-Disposition", "inline; filename=" & strFileName)
-                    .BinaryWrite(myByteArray.ToArray)
+                    .BinaryWrite(myStream.ToArray)
                     .End()
                 End With
 
@@ -99,10 +99,10 @@ Public Class ReportXLS
 
                 crReport = rptAcct.ReportDefinition.ReportObjects("Comment")
                 crReport.text = "Calls From: - " & Session("FromDate") & " through " & Session("ToDate")
-                Dim myByteArray As MemoryStream
+                Dim myStream As MemoryStream
                 Dim strFileName As String
                 strFileName = Replace(Date.Now().ToShortDateString(), "/", "-") & ".xls"
-                myByteArray = rptAcct.ExportToStream(ExportFormatType.Excel)
+                myStream = rptAcct.ExportToStream(ExportFormatType.Excel)
 
                 data.cnnConnection.Close()
                 With HttpContext.Current.Response
@@ -110,7 +110,7 @@ Public Class ReportXLS
                     .ClearHeaders()
                     .ContentType = "application/xls"
                     .AddHeader("Content-Disposition", "inline; filename=" & strFileName)
-                    .BinaryWrite(myByteArray.ToArray)
+                    .BinaryWrite(myStream.ToArray)
                     .End()
                 End With
         End Select

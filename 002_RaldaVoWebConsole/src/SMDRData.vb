@@ -45,16 +45,13 @@ Public Class SMDRData
     End Function
     
     Function InitRecordNavigation() As String
-        Dim strConnect As String
-
-        strConnect = MSDE_CONNECTION_STRING
         If Not HasConnected Then
             Dim ConnectLoop As Boolean = True
             Dim ConnectAttempts As Integer = 0
             While ConnectLoop
                 Try
                     cnnConnection.ConnectionTimeout = 20
-                    cnnConnection.Open(strConnect)
+                    cnnConnection.Open(MSDE_CONNECTION_STRING)
 
                     If cnnConnection.State <> 1 Then
                         Throw New Exception("Connection failed.")
