@@ -71,7 +71,7 @@ Public Class DataHandler
             Expr = Expr & "'" & SqlText(Mid(message, pDate(0), pDate(1))) & "', "
             Expr = Expr & "'" & SqlText(Mid(message, pExtension(0), pExtension(1))) & "', "
             Dial = Trim(Mid(message, pDial(0), pDial(1)))
-            code = Right(Dial, 2)
+            Code = Right(Dial, 2)
             ' A dial field shorter than two characters makes Left throw, so the call is not
             ' stored.
             Dial = Left(Dial, Len(Dial) - 2)
@@ -152,20 +152,19 @@ Public Class DataHandler
 
     Public Function InitRecordNavigation() As String
         'Open Database
-        Dim strDb1 As String = MSDE_CONNECTION_STRING
         If HasConnected = False Then
-            Dim bIsConnected As Boolean = True
+            Dim bIsConnecting As Boolean = True
             ' Retries every five seconds until the database opens. The constructor waits here, and
             ' the loop does not end while the file cannot be opened.
-            While bIsConnected
+            While bIsConnecting
                 Try
                     cnnConnection.ConnectionTimeout = 20
-                    cnnConnection.Open(strDb1)
+                    cnnConnection.Open(MSDE_CONNECTION_STRING)
                     ' State 1 is adStateOpen.
                     If cnnConnection.State <> 1 Then
                         Throw New Exception("Connection failed.")
                     End If
-                    bIsConnected = False
+                    bIsConnecting = False
                     HasConnected = True
                 Catch ex As Exception
                     'doing nothing here, just trying to connect again in 5 seconds
