@@ -10,20 +10,19 @@ public sealed class Program {
 
 	static string FindCassiniServerExe(out string searchFolder) {
 		Assembly assy = typeof(Program).Assembly;
-		string asyPath = assy.Location;
-		FileInfo fi = new FileInfo(asyPath);
+		FileInfo fi = new FileInfo(assy.Location);
 		DirectoryInfo di = fi.Directory;
 		searchFolder = di.FullName;
 		string searchPattern = string.Format("{0}*.exe", assy.GetName().Name);
-		FileInfo[] ea = di.GetFiles(searchPattern);
+		FileInfo[] exes = di.GetFiles(searchPattern);
 		// The pattern also matches this shell's own EXE, so exactly two hits means the shell plus
 		// one server EXE. Zero, one or three or more hits all give null.
-		if(ea.Length != 2)
+		if(exes.Length != 2)
 			return null;
-		foreach(FileInfo fi2 in ea) {
+		foreach(FileInfo exe in exes) {
 			// Both names start with the shell's name, so the longer one is the server EXE.
-			if(fi2.Name.Length > fi.Name.Length)
-				return fi2.FullName;
+			if(exe.Name.Length > fi.Name.Length)
+				return exe.FullName;
 		}
 		return null;
 	}
