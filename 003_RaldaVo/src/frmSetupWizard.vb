@@ -108,9 +108,9 @@ Public Class frmSetupWizard
 
     Private Sub setINI()
 
-        Dim zINI As New SMDRLib.IniFileReader(strINI)
+        Dim objINI As New SMDRLib.IniFileReader(strINI)
 
-        With zINI
+        With objINI
 
             .SetIniValue("Application", "Path", Application.StartupPath)
             ' Drops the first three characters, so "COM3" is stored as "3". The "TCP/IP" choice is
@@ -168,7 +168,7 @@ Public Class frmSetupWizard
             .XmlDoc.Save(strINI)
         End With
 
-        zINI = Nothing
+        objINI = Nothing
         '--Set the check box ( Run on start )
         Try
             If chkRunOnStart.Checked Then
@@ -315,11 +315,11 @@ Public Class frmSetupWizard
     Private Sub GetModelFromInf(ByVal FileName As String)
         Dim modArray() As String
         Dim M
-        Dim zINI As SMDRLib.IniFileReader = New SMDRLib.IniFileReader(FileName)
+        Dim objINI As SMDRLib.IniFileReader = New SMDRLib.IniFileReader(FileName)
         Dim sec As Collections.Specialized.StringCollection
 
         ComboBox2.Items.Clear()
-        sec = zINI.AllSections
+        sec = objINI.AllSections
 
         If sec.Count = 0 Then
             ComboBox2.Items.Clear()
@@ -331,18 +331,18 @@ Public Class frmSetupWizard
                 ComboBox2.Items.Add(UCase(modArray(M)))
             Next
         End If
-        zINI = Nothing
+        objINI = Nothing
         ' With an .inf that has no sections the model list is empty and this line throws.
         ComboBox2.SelectedIndex = 0
     End Sub
     Private Sub GetDefaultComSettings(ByVal sManuf As String, ByVal sSwitch As String)
 
         Dim defComSettings
-        Dim zINI As SMDRLib.IniFileReader = New SMDRLib.IniFileReader(Application.StartupPath & "\" & sManuf & ".inf")
+        Dim objINI As SMDRLib.IniFileReader = New SMDRLib.IniFileReader(Application.StartupPath & "\" & sManuf & ".inf")
         ' The COM value reads "baud,parity,databits,stopbits", for example "9600,0,8,1" (parity as
         ' a list index). With fewer than four fields the indexing below throws. That is ignored
         ' during Load and when the model changes.
-        defComSettings = Split(zINI.GetIniValue(sSwitch, "COM"), ",")
+        defComSettings = Split(objINI.GetIniValue(sSwitch, "COM"), ",")
 
         ' On these drop-down lists, setting Text selects an item only when it matches one exactly.
         ' Otherwise the old selection stays.
@@ -351,7 +351,7 @@ Public Class frmSetupWizard
         ComboParity.SelectedIndex = Int(defComSettings(1))
         ComboDataBits.Text = defComSettings(2)
 
-        zINI = Nothing
+        objINI = Nothing
     End Sub
 
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged

@@ -107,7 +107,7 @@ Public Class frmSplash
     End Sub
 
     Private Sub CollectTelnetData()
-        Dim x As DateTime = Now
+        Dim dStart As DateTime = Now
         Telnet1.Connected = True
 
         ' IsConnected is set by Telnet1_ConnectedEvent, which only runs while DoEvents pumps
@@ -115,7 +115,7 @@ Public Class frmSplash
         ' reconnect: Timer2 is then still running and tries again.
         While Not IsConnected
             Application.DoEvents()
-            If Now > DateAdd(DateInterval.Second, 35, x) Then
+            If Now > DateAdd(DateInterval.Second, 35, dStart) Then
                 If Timer2.Enabled Then Exit Sub
                 MsgBox("Error 012 - Could not connect to host: " & strTCPHost)
                 End
@@ -528,10 +528,9 @@ Public Class frmSplash
     End Sub
 
     Private Sub Telnet1_DataIn(ByVal sender As Object, ByVal e As AxTELNETLib._ITelnetEvents_DataInEvent) Handles Telnet1.DataIn
-        Dim c As Char = Chr(13)
         Dim intcnt As Integer
         Dim s As String
-        Dim i As Object
+        Dim pieces As Object
         s = e.text
         ' U+2009 (thin space) is removed before splitting.
         s = s.Replace(ChrW(&H2009), "")
@@ -540,21 +539,21 @@ Public Class frmSplash
             ' piece itself is passed on, and "assword:" matches either case of the first letter.
             ' The piece after the last CR is a record still on its way: it waits in strTelnet for
             ' the rest, unless it was a prompt, which is answered and dropped.
-            i = Split(strTelnet & s, vbCr)
+            pieces = Split(strTelnet & s, vbCr)
 
-            For intcnt = 0 To UBound(i)
-                If InStr(i(intcnt), "login:") Then
+            For intcnt = 0 To UBound(pieces)
+                If InStr(pieces(intcnt), "login:") Then
                     Telnet1.Send("smdr" & vbCr)
-                    i(intcnt) = ""
+                    pieces(intcnt) = ""
                 End If
-                If InStr(i(intcnt), "assword:") Then
+                If InStr(pieces(intcnt), "assword:") Then
                     Telnet1.Send(strTCPPassword & vbCr)
-                    i(intcnt) = ""
+                    pieces(intcnt) = ""
                 End If
                 'write the smdr data the phonebook class for processing.
-                If intcnt < UBound(i) Then WriteToFile(Clean(i(intcnt)))
+                If intcnt < UBound(pieces) Then WriteToFile(Clean(pieces(intcnt)))
             Next
-            strTelnet = i(UBound(i))
+            strTelnet = pieces(UBound(pieces))
 
         Catch ex As Exception
             If LogToFile Then

@@ -26,7 +26,7 @@ namespace AxSKCLLib
         readonly int sessionCode = new Random().Next(1000, 9999);
 
         public event _ILFileEvents_StatusChangedEventHandler StatusChanged;
-        public new event EventHandler Error;
+        public event EventHandler Error;
 
         public string LFPassword { get; set; }
         public int LFOpenFlags { get; set; }

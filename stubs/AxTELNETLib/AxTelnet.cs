@@ -41,7 +41,7 @@ namespace AxTELNETLib
         public event _ITelnetEvents_DataInEventHandler DataIn;
         public event _ITelnetEvents_ConnectedEventHandler ConnectedEvent;
         public event _ITelnetEvents_DisconnectedEventHandler Disconnected;
-        public new event _ITelnetEvents_ErrorEventHandler Error;
+        public event _ITelnetEvents_ErrorEventHandler Error;
 
         public string RemoteHost { get; set; }
         public int RemotePort { get; set; }
