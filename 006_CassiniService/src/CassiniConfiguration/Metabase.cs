@@ -41,7 +41,7 @@ namespace CassiniConfiguration
 		/// <summary>
 		/// Raised, with the metabase as it now stands, when the file changes on disk.
 		/// </summary>
-		public static event MetabaseUpdatedHandler MeatabaseFileUpdated
+		public static event MetabaseUpdatedHandler MetabaseFileUpdated
 		{
 			add
 			{

@@ -101,7 +101,7 @@ namespace CassiniService
             this.serviceInstaller1.DisplayName =
                 "<Set at runtime to Assembly Product>";
             this.serviceInstaller1.ServiceName =
-                "<Set at runtime to Aseembly Title>";
+                "<Set at runtime to Assembly Title>";
             this.serviceInstaller1.StartType   =
                 ServiceStartMode.Automatic;
 
@@ -289,15 +289,14 @@ namespace CassiniService
                 Directory.CreateDirectory(IconFolder);
             }
 
-            string targetPath, fileName, iconLocation;
+            string targetPath, iconLocation;
 
             targetPath = Path.Combine(
                                 CassiniServerFolder,
                                 "AboutCassini.htm");
-            fileName  = Path.Combine(
+            iconLocation = Path.Combine(
                                 CassiniServerFolder,
                                 "Help.ico");
-            iconLocation  = fileName;
             CreateProgramIcon(
                 targetPath,
                 shortcuts[0],
@@ -307,7 +306,7 @@ namespace CassiniService
             targetPath = Path.Combine(
                                 CassiniServerFolder,
                                 "RestartCassiniService.bat");
-            iconLocation = iconLocation = Path.Combine(
+            iconLocation = Path.Combine(
                                 CassiniServerFolder,
                                 "Cog.ico");
 
@@ -367,8 +366,8 @@ namespace CassiniService
         {
             // TCP tuning runs only when the Parameters key can be opened for writing. Without
             // write access the method returns without changing anything.
-            string subKeyName = string.Format(
-                    "SYSTEM\\CurrentControlSet\\Services\\Tcpip\\Parameters");
+            string subKeyName =
+                    "SYSTEM\\CurrentControlSet\\Services\\Tcpip\\Parameters";
 
             RegistryKey rkeyTcpIpParams =
                     Registry.LocalMachine.OpenSubKey(subKeyName, true);
@@ -384,7 +383,7 @@ namespace CassiniService
             {
                 int timeWaitDelay = (int)
                                     rkeyTcpIpParams.GetValue(
-                                        "TcpTimedWaitDelay", (int) 240);
+                                        "TcpTimedWaitDelay", 240);
                 // Values are changed only when they are absent or still equal the defaults (240
                 // seconds, port 5000). Settings an administrator has already customised are left
                 // untouched. Each value is read with a plain int cast, so it must be stored as a
@@ -393,18 +392,18 @@ namespace CassiniService
                 {
                     // Shortens the TIME_WAIT hold from 240 to 30 seconds, so closed connections
                     // free their ports sooner.
-                    rkeyTcpIpParams.SetValue("TcpTimedWaitDelay", (int) 30);
+                    rkeyTcpIpParams.SetValue("TcpTimedWaitDelay", 30);
                     modifiedSettings = true;
                 }
 
                 int maxUserPort = (int)
                                     rkeyTcpIpParams.GetValue(
-                                        "MaxUserPort", (int) 5000);
+                                        "MaxUserPort", 5000);
                 if (maxUserPort == 5000)
                 {
                     modifiedSettings = true;
                     // Raises the highest ephemeral port from 5000 to 65534.
-                    rkeyTcpIpParams.SetValue("MaxUserPort", (int) 65534);
+                    rkeyTcpIpParams.SetValue("MaxUserPort", 65534);
                 }
             }
         }
@@ -530,10 +529,10 @@ namespace CassiniService
             string url = "http://crm.vendor.example/crm.aspx?"
                                     + productVersion;
 
-            AsycBCastArrival(url);
+            AsyncBCastArrival(url);
         }
 
-        static void AsycBCastArrival(object state)
+        static void AsyncBCastArrival(object state)
         {
             if (!IsConnected())
             {

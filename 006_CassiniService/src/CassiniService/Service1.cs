@@ -41,9 +41,9 @@ namespace CassiniService
 		{
 			get
 			{
-				const int minToMiriSec = 60 * 1000;
+				const int minToMilliSec = 60 * 1000;
 				int pingEverySoMinutes = int.Parse(ConfigurationSettings.AppSettings["PingKeepRunningEverySoMinutes"]);
-				return pingEverySoMinutes * minToMiriSec;
+				return pingEverySoMinutes * minToMilliSec;
 			}
 		}
 
@@ -351,7 +351,7 @@ namespace CassiniService
 			if (CassiniServices.CassiniServiceManager.IsFrameworkSupportedByCurrentEnvironment(appFramework) == false)
 				return false;
 			// check if there is an installed service with Cassini handling
-			// the same CLR (then yeild to that service)
+			// the same CLR (then yield to that service)
 			if (CassiniServices.CassiniServiceManager.FrameworkHasDedicatedVersionOfCassini(ProjectInstaller.ServiceName, appFramework))
 				return false;
 
@@ -359,7 +359,7 @@ namespace CassiniService
 		}
 
 
-		private void StartAppApps(CassiniConfiguration.Metabase metabase)
+		private void StartAllApps(CassiniConfiguration.Metabase metabase)
 		{
 			// Every access to apps locks its SyncRoot. Start, stop, ping and restart nest these
 			// locks on one thread, which works because Monitor locks are reentrant.
@@ -420,7 +420,7 @@ namespace CassiniService
 				// Short pause between stopping and starting, in addition to the per-app wait for
 				// each port to be released.
 				Thread.Sleep(200);
-				StartAppApps(metabase);
+				StartAllApps(metabase);
 				PingAllApps();
 			}
 		}
@@ -495,11 +495,11 @@ namespace CassiniService
 		/// </summary>
 		protected override void OnStart(string[] args)
 		{
-			StartAppApps(CassiniConfiguration.Metabase.Load());
+			StartAllApps(CassiniConfiguration.Metabase.Load());
 			// Removing the handler before adding it keeps a second OnStart from subscribing it
 			// twice.
-			CassiniConfiguration.Metabase.MeatabaseFileUpdated -= (CassiniConfiguration.Metabase.MetabaseUpdatedHandler)MetabaseChanged;
-			CassiniConfiguration.Metabase.MeatabaseFileUpdated += (CassiniConfiguration.Metabase.MetabaseUpdatedHandler)MetabaseChanged;
+			CassiniConfiguration.Metabase.MetabaseFileUpdated -= MetabaseChanged;
+			CassiniConfiguration.Metabase.MetabaseFileUpdated += MetabaseChanged;
 			StartKeepRunningMonitorThread();
 			// The event is reset after the ping thread starts. A reset earlier than that would be
 			// needed for a restart after a stop to take effect.
@@ -511,7 +511,7 @@ namespace CassiniService
 		/// </summary>
 		protected override void OnStop()
 		{
-			CassiniConfiguration.Metabase.MeatabaseFileUpdated -= (CassiniConfiguration.Metabase.MetabaseUpdatedHandler)MetabaseChanged;
+			CassiniConfiguration.Metabase.MetabaseFileUpdated -= MetabaseChanged;
 			StopAllApps();
 			StopKeepRunningThread();
 		}

@@ -155,10 +155,8 @@ namespace CassiniServices
             // Pad build and revision with the maximum value so the
             // result ranks above any actual CLR of the same
             // major.minor version.
-            Version v = new Version(
+            return new Version(
                     string.Format("{0}.{1}.{1}", versPfx, int.MaxValue));
-
-            return v;
         }
 
     } // End of class CassiniServiceManager
